@@ -1,0 +1,43 @@
+Partial Class DateTimeBox
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        box = New DateTimeTextBox
+        AMPM = New Label
+
+        Controls.AddRange(New Control() {box, AMPM})
+
+        SuspendLayout()
+
+        box.Dock = System.Windows.Forms.DockStyle.Fill
+        box.Visible = True
+
+        AMPM.Dock = DockStyle.Right
+        AMPM.Width = 22
+        AMPM.Text = "AM"
+        AMPM.Visible = False
+
+        ResumeLayout(False)
+
+    End Sub
+
+    Public WithEvents AMPM As Label
+    Public WithEvents box As DateTimeTextBox
+
+End Class
