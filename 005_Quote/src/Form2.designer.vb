@@ -21,7 +21,7 @@ Partial Class Form2
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.cmbProd = New System.Windows.Forms.ComboBox()
-        Me.Ds2 = New Quote.Ds()
+        Me.Ds2 = New Quote.DsProduct()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.btnAdd = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
@@ -288,12 +288,12 @@ Partial Class Form2
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents OleDbDataAdapter1 As System.Data.OleDb.OleDbDataAdapter
     Friend WithEvents OleDbConnection1 As System.Data.OleDb.OleDbConnection
-    Friend WithEvents Ds1 As Quote.Ds
+    Friend WithEvents Ds1 As Quote.DsProduct
     Friend WithEvents OleDbSelectCommand1 As System.Data.OleDb.OleDbCommand
     Friend WithEvents OleDbInsertCommand1 As System.Data.OleDb.OleDbCommand
     Friend WithEvents OleDbUpdateCommand1 As System.Data.OleDb.OleDbCommand
     Friend WithEvents OleDbDeleteCommand1 As System.Data.OleDb.OleDbCommand
-    Friend WithEvents Ds2 As Quote.Ds
+    Friend WithEvents Ds2 As Quote.DsProduct
     Friend WithEvents txtSRP As System.Windows.Forms.ComboBox
     Friend WithEvents txtQty As System.Windows.Forms.TextBox
     Friend WithEvents txttype As System.Windows.Forms.ComboBox

@@ -100,6 +100,13 @@ Public Class Form4
 
 	End Sub
 
+	Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
+		Dim dlg As New ExpertSearch 'open dialog to select a product
+		If dlg.Execute("Select * from ProductList", Connection, 0) Then
+			Me.BindingContext(DsProd1, "ProductList").Position = DsProd1.ProductList.Rows.IndexOf(DsProd1.ProductList.FindByProductID(dlg.FieldValue))
+		End If
+	End Sub
+
 	Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
 		Me.BindingContext(DsProd1, "ProductList").RemoveAt(Me.BindingContext(DsProd1, "ProductList").Position)
 		' Without a table name, Update uses the "Table" mapping to ProductList; the delete

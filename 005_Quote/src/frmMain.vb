@@ -224,6 +224,7 @@ Public Class FrmMain
             ' an open connection throws.
             cn.Close()
             Tbl.Rows.Clear()
+            Tbl.Columns.Clear()
             cn.Open()
             ' Clear removes rows only. Tables and relations stay in ds.
             ds.Clear()
@@ -252,6 +253,8 @@ Public Class FrmMain
 
             ' The relation also creates constraints. Reference must be unique in QuoteDoc, and
             ' every QuoteTran Reference must have a matching QuoteDoc row, or this throws.
+            ' The relation and the bindings stay in ds from an earlier Find, so they are made once.
+            If ds.Relations("DocTran") Is Nothing Then
             ds.Relations.Add("DocTran", ds.Tables("QuoteDoc").Columns("Reference"), ds.Tables("QuoteTran").Columns("Reference"))
 
             txtRef.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "Reference")
@@ -261,6 +264,7 @@ Public Class FrmMain
             txtdiscount.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "Discount")
             txtspldiscount.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "SplDiscount")
             txtgrand.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "QuoteTotal")
+            End If
 
             DataGrid1.DataSource = ds.Tables("QuoteDoc")
             ' Binding through the relation makes the grid show only the lines of the QuoteDoc row
@@ -270,6 +274,8 @@ Public Class FrmMain
             ' Taken from the same source as the text box bindings, so changing cm.Position moves
             ' the header fields and the grid lines together.
             cm = Me.BindingContext(ds.Tables("QuoteDoc"))
+            ' Find shows the first quote; setting it again lets Mono's grid follow to its lines.
+            cm.Position = 0
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OKOnly, "Error")
         End Try
@@ -339,14 +345,13 @@ Public Class FrmMain
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
         'code to delete the record
         Try
-            ' The header row is removed and sent to the database before any line rows are touched.
-            Me.BindingContext(ds, "QuoteDoc").RemoveAt(Me.BindingContext(ds, "QuoteDoc").Position)
+            ' The shown header row is removed through cm, the manager its fields are bound to; the
+            ' DocTran relation deletes its lines with it. The header is sent to the database first.
+            cm.RemoveAt(cm.Position)
             Dim dDelDoc As New OleDbCommandBuilder(daDoc)
             daDoc.DeleteCommand = dDelDoc.GetDeleteCommand
             daDoc.Update(ds, "QuoteDoc")
 
-            Me.BindingContext(ds, "QuoteTran").RemoveAt(Me.BindingContext(ds, "QuoteTran").Position)
-            ds.Tables("QuoteTran").Rows(0).Delete()
             Me.BindingContext(ds, "QuoteTran").EndCurrentEdit()
 
             Dim dDelTran As New OleDbCommandBuilder(daTran)
@@ -372,6 +377,8 @@ Public Class FrmMain
 
         daDoc.MissingSchemaAction = MissingSchemaAction.AddWithKey
         daTran.MissingSchemaAction = MissingSchemaAction.AddWithKey
+        ' The reload refreshes only the original values, so edits of the shown quote stay.
+        daDoc.FillLoadOption = LoadOption.PreserveChanges
         txtgrand.Text = GrandTotal(Val(txtdiscount.Text), Val(txtspldiscount.Text))
         Try
 
@@ -388,8 +395,9 @@ Public Class FrmMain
             drDoc("SplDiscount") = txtspldiscount.Text
             drDoc("QuoteTotal") = txtgrand.Text
 
-            ' Commits pending text box edits into the bound QuoteDoc row so HasChanges sees them.
-            Me.BindingContext(ds, "QuoteDoc").EndCurrentEdit() 'end the modified edit
+            ' Commits pending text box edits into the bound QuoteDoc row so HasChanges sees them,
+            ' through the manager the text boxes are bound to.
+            Me.BindingContext(ds.Tables("QuoteDoc")).EndCurrentEdit() 'end the modified edit
 
             If ds.HasChanges() Then 'submit the modified data to the database
 
