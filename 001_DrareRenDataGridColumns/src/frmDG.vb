@@ -562,10 +562,11 @@ Public Class frmDG
     End Sub
 
     ''' <summary>
-    ''' Encoding.Default turns each char back into one byte for Image.FromStream.
+    ''' Windows-1252, the code page of VB's Chr, turns each char back into one byte for
+    ''' Image.FromStream.
     ''' </summary>
     Private Function ImageFromString(ByVal StringImage As String) As Image
-        Dim convert As System.Text.Encoding = System.Text.Encoding.Default
+        Dim convert As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
         Dim statByte() As Byte = New Byte(StringImage.Length - 1) {}
         statByte = convert.GetBytes(StringImage.ToCharArray)
         ' The MemoryStream is left open because Image.FromStream needs its stream for the lifetime
