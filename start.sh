@@ -3,7 +3,6 @@
 # from the build that build.sh made. Quote keeps its data in Quotation.mdb in the folder that
 # QUOTE_DATA_DIR names (default: the current folder), made from the schema where it is missing.
 here="$(cd "$(dirname "$0")" && pwd)"
-export MONO_IOMAP=all
 if [ -n "$1" ]; then
   exe="$here/examples/$1/bin/Debug/net48/$1.exe"
 else
