@@ -1,7 +1,7 @@
 #!/bin/bash
 # Installs what is missing (Debian packages), builds every part and runs all tests under Xvfb;
 # exits non-zero when the build or a test fails.
-set -e
+set -eo pipefail
 cd "$(dirname "$0")"
 pkgs="mono-devel libmono-system-windows-forms4.0-cil libmono-sqlite4.0-cil libmono-system-xml-linq4.0-cil xvfb xauth sqlite3"
 if ! dpkg -s $pkgs >/dev/null 2>&1; then

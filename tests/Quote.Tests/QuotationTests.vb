@@ -74,17 +74,22 @@ Public Class QuotationTests
     Public Sub CustomerLookupFindsAndReturnsTheChosenID()
         frm.btnNew.PerformClick()
         frm.txtCustomer.Text = "none"
-        Dim rows As Integer
+        Dim rows As New List(Of Integer)
         Dialogs(AddressOf frm.Button1.PerformClick, Sub(f)
                                                          Dim c As Customer = CType(f, Customer)
+                                                         Dim shown = Sub() rows.Add(c.BindingContext(c.ResultsGrid.DataSource, c.ResultsGrid.DataMember).Count)
+                                                         shown()
                                                          c.cmbLookIn.SelectedIndex = 1
                                                          c.cmbMatch.SelectedIndex = 0
                                                          c.txtFindWhat.Text = "Bolt"
                                                          c.btnSearch.PerformClick()
-                                                         rows = CType(c.ResultsGrid.DataSource, DataView).Count
+                                                         shown()
+                                                         c.btnClearSearch.PerformClick()
+                                                         shown()
+                                                         c.btnSearch.PerformClick()
                                                          c.btnOK.PerformClick()
                                                      End Sub)
-        Assert.Equal(1, rows)
+        Assert.Equal({2, 1, 2}, rows)
         Assert.Equal("C002", frm.txtCustomer.Text)
         Dialogs(AddressOf frm.Button1.PerformClick, Sub(f) CType(f, Customer).btnCancel.PerformClick())
         Assert.Equal("C002", frm.txtCustomer.Text)
