@@ -3,7 +3,7 @@
 # exits non-zero when the build or a test fails.
 set -eo pipefail
 cd "$(dirname "$0")"
-pkgs="mono-devel libmono-system-windows-forms4.0-cil libmono-sqlite4.0-cil libmono-system-xml-linq4.0-cil xvfb xauth sqlite3"
+pkgs="mono-devel libmono-system-windows-forms4.0-cil libmono-system-data4.0-cil libmono-sqlite4.0-cil libmono-system-xml-linq4.0-cil xvfb xauth sqlite3"
 if ! dpkg -s $pkgs >/dev/null 2>&1; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $pkgs >/dev/null
 fi
