@@ -226,8 +226,14 @@ Public Class FrmMain
             Tbl.Rows.Clear()
             Tbl.Columns.Clear()
             cn.Open()
+            ' The new quote is not bound to the quotes that Find loaded; a later Find binds the boxes
+            ' to a new ds. Mono keeps a removed binding's handlers, which leave emptied tables alone.
+            For Each c As Control In New Control() {txtRef, dtpQuote, cmbTerms, txtCustomer, txtdiscount, txtspldiscount, txtgrand}
+                c.DataBindings.Clear()
+            Next
             ' Clear removes rows only. Tables and relations stay in ds.
             ds.Clear()
+            ds = New DataSet()
             txtRef.Text = ""
             dtpQuote.Text = ""
             cmbTerms.Text = ""
@@ -248,6 +254,9 @@ Public Class FrmMain
             cn.Close()
             cn.Open()
             ds.Clear()
+            ' Filled with keys, as btnSave and btnEdit fill, so that their reloads merge into these rows.
+            daDoc.MissingSchemaAction = MissingSchemaAction.AddWithKey
+            daTran.MissingSchemaAction = MissingSchemaAction.AddWithKey
             daDoc.Fill(ds, "QuoteDoc")
             daTran.Fill(ds, "QuoteTran")
 
@@ -359,6 +368,8 @@ Public Class FrmMain
 
 
             daTran.Update(ds, "QuoteTran")
+            ' Mono's grid follows to the lines of the quote now shown only when the list is refreshed.
+            cm.Refresh()
             MsgBox("Record deleted.", MsgBoxStyle.OKOnly, "Delete")
         Catch ex As Exception
 
@@ -380,6 +391,11 @@ Public Class FrmMain
         ' The reload refreshes only the original values, so edits of the shown quote stay.
         daDoc.FillLoadOption = LoadOption.PreserveChanges
         txtgrand.Text = GrandTotal(Val(txtdiscount.Text), Val(txtspldiscount.Text))
+        ' Written into the shown row before the reload pushes the row's values back into the boxes;
+        ' Mono's EndCurrentEdit pulls no control values either.
+        For Each b As Binding In txtgrand.DataBindings
+            b.WriteValue()
+        Next
         Try
 
 
@@ -439,11 +455,12 @@ Public Class FrmMain
     ''' </summary>
     Public Function GrandTotal(ByVal disc As Decimal, ByVal spldisc As Decimal) As Decimal
         Dim Grand As Decimal
-        Dim irow As Integer = Tbl.Rows.Count()
+        Dim irow As Integer = Me.BindingContext(If(DataGrid1.DataSource, Tbl), DataGrid1.DataMember).Count
         Dim q As Integer = 0
         Dim orig As Decimal = 0
 
-        ' Reads the grid by row index using Tbl's row count, so the grid must be showing Tbl.
+        ' Reads the grid by row index over the lines it shows: Tbl's, or the shown quote's after
+        ' Find.
         ' Column 4 is Total because FormatGrid adds ID, Product Description, Qty, SRP, Total in
         ' that order.
         Do While irow > 0

@@ -110,6 +110,8 @@ Public Class QuotationTests
 
     <Fact>
     Public Sub GrandTotalTakesThePercentThenTheSpecialDiscount()
+        frm.btncompute.PerformClick()
+        Assert.Equal(0D, CDec(frm.txtgrand.Text))
         NewQuote("Q-1")
         frm.btncompute.PerformClick()
         Assert.Equal(81.85D, CDec(frm.txtgrand.Text))
@@ -127,15 +129,15 @@ Public Class QuotationTests
         Assert.Equal(1, Query("SELECT * FROM QuoteDoc").Rows.Count)
     End Sub
 
-    Private Sub SaveTwoAndFind()
-        NewQuote("Q-1")
-        Dialogs(AddressOf frm.btnSave.PerformClick)
-        frm.btnNew.PerformClick()
-        frm.txtRef.Text = "Q-2"
-        AddItem("P200", 4)
-        frm.txtdiscount.Text = "0"
-        frm.txtspldiscount.Text = "0"
-        Dialogs(AddressOf frm.btnSave.PerformClick)
+    ' A quote stored as Save stores it: the header, discounts 10 and 5, and a P100 line a quantity.
+    Private Sub Stored(ByVal ref As String, ByVal ParamArray qtys As Integer())
+        Execute($"INSERT INTO QuoteDoc VALUES ('{ref}', 'Tuesday, 02 January 2024', 'COD', 'C001', 10, 5, 0)")
+        For Each q As Integer In qtys
+            Execute($"INSERT INTO QuoteTran (Reference, ProductID, ProductDescription, Qty, ExtAmount) VALUES ('{ref}', 'P100', 'Steel shelf', {q}, {q * 25.5D})")
+        Next
+    End Sub
+
+    Private Sub Find()
         Assert.Empty(Dialogs(AddressOf frm.btnFind.PerformClick))
     End Sub
 
@@ -145,7 +147,9 @@ Public Class QuotationTests
 
     <Fact>
     Public Sub FindMovesHeaderAndLinesTogether()
-        SaveTwoAndFind()
+        Stored("Q-1", 2, 1)
+        Stored("Q-2", 4)
+        Find()
         Assert.Equal(("Q-1", 2), (frm.txtRef.Text, Lines()))
         frm.btnlast.PerformClick()
         Assert.Equal(("Q-2", 1), (frm.txtRef.Text, Lines()))
@@ -157,24 +161,52 @@ Public Class QuotationTests
     End Sub
 
     <Fact>
-    Public Sub UpdateWritesTheShownHeader()
-        SaveTwoAndFind()
+    Public Sub GrandTotalAfterFindCountsTheShownLines()
+        Stored("Q-1", 2, 1)
+        Find()
+        frm.btncompute.PerformClick()
+        Assert.Equal(63.85D, CDec(frm.txtgrand.Text))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateWritesTheShownHeaderAndItsNewTotal()
+        Stored("Q-1", 2, 1)
+        Stored("Q-2", 4)
+        Find()
         frm.btnlast.PerformClick()
         frm.txtdiscount.Text = "20"
         frm.txtdiscount.DataBindings("Text").WriteValue()
         Assert.Equal({"Record has been updated successfully.", "Record Updated!"}, Dialogs(AddressOf frm.btnEdit.PerformClick))
-        Assert.Equal(20D, CDec(Query("SELECT Discount FROM QuoteDoc WHERE Reference = 'Q-2'").Rows(0)(0)))
+        Assert.Equal({20D, 76.6D}, Query("SELECT Discount, QuoteTotal FROM QuoteDoc WHERE Reference = 'Q-2'").Rows(0).ItemArray.Select(Function(v) CDec(v)))
         Assert.Equal(10D, CDec(Query("SELECT Discount FROM QuoteDoc WHERE Reference = 'Q-1'").Rows(0)(0)))
     End Sub
 
     <Fact>
+    Public Sub NewAfterFindSavesAQuoteOfItsOwnAndTheFormCloses()
+        Stored("Q-1", 2, 1)
+        Find()
+        NewQuote("Q-4")
+        Assert.Equal({"Record Saved!"}, Dialogs(AddressOf frm.btnSave.PerformClick))
+        Assert.Equal({"Q-1", "Q-4"}, Query("SELECT Reference FROM QuoteDoc ORDER BY Reference").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        Assert.Equal({2, 2}, Query("SELECT COUNT(*) FROM QuoteTran GROUP BY Reference ORDER BY Reference").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
+        frm.btnExit.PerformClick()
+        Application.DoEvents()
+        Assert.True(frm.IsDisposed)
+        Assert.Single(Application.OpenForms.OfType(Of Main))
+    End Sub
+
+    <Fact>
     Public Sub DeleteRemovesOnlyTheShownQuote()
-        SaveTwoAndFind()
-        frm.btnlast.PerformClick()
+        Stored("Q-1", 2, 1)
+        Stored("Q-2", 4)
+        Stored("Q-3", 1, 1, 1)
+        Find()
+        frm.btnnext.PerformClick()
         Dialogs(AddressOf frm.btnDel.PerformClick)
-        Assert.Equal({"Q-1"}, Query("SELECT Reference FROM QuoteDoc").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
-        Assert.Equal(2, Query("SELECT * FROM QuoteTran").Rows.Count)
-        Assert.Empty(Dialogs(AddressOf frm.btnFind.PerformClick))
+        Assert.Equal({"Q-1", "Q-3"}, Query("SELECT Reference FROM QuoteDoc ORDER BY Reference").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        Assert.Equal(5, Query("SELECT * FROM QuoteTran").Rows.Count)
+        Assert.Equal(("Q-3", 3), (frm.txtRef.Text, Lines()))
+        Find()
         Assert.Equal(("Q-1", 2), (frm.txtRef.Text, Lines()))
     End Sub
 
