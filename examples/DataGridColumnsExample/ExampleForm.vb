@@ -72,6 +72,8 @@ Public Class BoxColumn
     Public Sub New(ByVal host As Control, ByVal editor As TextBoxBase, ByVal name As String)
         Me.host = host
         Me.editor = editor
+        ' Hidden until Edit shows it, so a Commit before the first Edit leaves the cell alone.
+        host.Visible = False
         MappingName = name
         HeaderText = name
     End Sub

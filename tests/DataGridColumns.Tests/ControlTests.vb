@@ -156,7 +156,19 @@ Public Class ControlTests
     End Sub
 
     <Fact>
-    Public Sub DateTimeBoxAmPmLabelSwaps()
+    Public Sub DateTimeBoxKeepsTheDayItOpensAndItsAmPmLabelSwaps()
+        frm.grid.Focus()
+        frm.grid.CurrentCell = New DataGridCell(0, 2)
+        Assert.Equal("01/02/2024", frm.dateBox.box.Text)
+        frm.num.Focus()
+        Assert.Equal("01/02/2024", frm.grid(0, 2))
+        frm.grid.Focus()
+        frm.grid.CurrentCell = New DataGridCell(0, 2)
+        frm.dateBox.box.Text = ""
+        Type(frm.dateBox.box, "05062024")
+        Press(frm.dateBox.box, Keys.Down)
+        frm.num.Focus()
+        Assert.Equal(("05/06/2024", 1), (CStr(frm.grid(0, 2)), frm.grid.CurrentCell.RowNumber))
         Click(frm.dateBox.AMPM)
         Assert.Equal("PM", frm.dateBox.AMPM.Text)
         Click(frm.dateBox.AMPM)
