@@ -392,9 +392,12 @@ Public Class FrmMain
         daDoc.FillLoadOption = LoadOption.PreserveChanges
         txtgrand.Text = GrandTotal(Val(txtdiscount.Text), Val(txtspldiscount.Text))
         ' Written into the shown row before the reload pushes the row's values back into the boxes;
-        ' Mono's EndCurrentEdit pulls no control values either.
+        ' Mono's EndCurrentEdit pulls no control values either. The edit that leaving a box leaves
+        ' open is ended first too, through the manager the boxes are bound to, so that the reload
+        ' keeps it and HasChanges sees it.
         For Each b As Binding In txtgrand.DataBindings
             b.WriteValue()
+            b.BindingManagerBase.EndCurrentEdit() 'end the modified edit
         Next
         Try
 
@@ -410,10 +413,6 @@ Public Class FrmMain
             drDoc("Discount") = txtdiscount.Text
             drDoc("SplDiscount") = txtspldiscount.Text
             drDoc("QuoteTotal") = txtgrand.Text
-
-            ' Commits pending text box edits into the bound QuoteDoc row so HasChanges sees them,
-            ' through the manager the text boxes are bound to.
-            Me.BindingContext(ds.Tables("QuoteDoc")).EndCurrentEdit() 'end the modified edit
 
             If ds.HasChanges() Then 'submit the modified data to the database
 

@@ -173,12 +173,12 @@ Public Class QuotationTests
         Stored("Q-1", 2, 1)
         Stored("Q-2", 4)
         Find()
-        frm.btnlast.PerformClick()
+        ' Typed into the quote that Find shows and left, as a user does: the box's own validation.
         frm.txtdiscount.Text = "20"
-        frm.txtdiscount.DataBindings("Text").WriteValue()
+        frm.ValidateChildren()
         Assert.Equal({"Record has been updated successfully.", "Record Updated!"}, Dialogs(AddressOf frm.btnEdit.PerformClick))
-        Assert.Equal({20D, 76.6D}, Query("SELECT Discount, QuoteTotal FROM QuoteDoc WHERE Reference = 'Q-2'").Rows(0).ItemArray.Select(Function(v) CDec(v)))
-        Assert.Equal(10D, CDec(Query("SELECT Discount FROM QuoteDoc WHERE Reference = 'Q-1'").Rows(0)(0)))
+        Assert.Equal({20D, 56.2D}, Query("SELECT Discount, QuoteTotal FROM QuoteDoc WHERE Reference = 'Q-1'").Rows(0).ItemArray.Select(Function(v) CDec(v)))
+        Assert.Equal(10D, CDec(Query("SELECT Discount FROM QuoteDoc WHERE Reference = 'Q-2'").Rows(0)(0)))
     End Sub
 
     <Fact>
