@@ -116,12 +116,13 @@ Public Class DataGridComboBox : Inherits ComboBox
 
     Private Sub ComboEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         Dim chk As System.Windows.Forms.ComboBox = DirectCast(sender, ComboBox)
-        ' The table is taken from DataSource only on the first Enter. A DataSource set later
-        ' is not searched.
+        ' The table is taken from DataSource on the first Enter that finds a DataTable there. A
+        ' DataSource set later is not searched.
         If Not isInitialized Then
-            isInitialized = True
-            tblOriginal = CType(chk.DataSource, DataTable)
+            tblOriginal = TryCast(chk.DataSource, DataTable)
+            isInitialized = tblOriginal IsNot Nothing
         End If
+        If Not isInitialized Then Return
         tblCopy = tblOriginal.Copy
         tblEdited = tblOriginal.Clone
     End Sub
@@ -269,6 +270,7 @@ Public Class DataGridComboBox : Inherits ComboBox
                         ' below then skips the copy.
                         results = tblOriginal.GetChanges().Rows
                         If (results.Count > 0) Then
+                            Dim editedRows As DataRow() = tblOriginal.Select("", "", DataViewRowState.Added Or DataViewRowState.ModifiedCurrent)
                             ' Pending edits are accepted before the master values are written,
                             ' and again afterwards, so the table ends with no pending changes.
                             tblOriginal.AcceptChanges()
@@ -278,12 +280,12 @@ Public Class DataGridComboBox : Inherits ComboBox
                             gr = CType(box.Parent, DataGrid)
                             DSD = CType(gr.DataSource, DataSet)
                             tblParent = DSD.Tables(0)
-                            For Each MRow In tblOriginal.Rows
+                            For Each MRow In editedRows
                                 For fieldIndex As Integer = 0 To 255
                                     If (ChildFields(fieldIndex) <> "") Then
-                                        ' Every lookup row gets the same master values. Pairs
-                                        ' share an index, and the first empty ChildFields
-                                        ' entry ends the list.
+                                        ' Each lookup row added or edited in the dialog gets the
+                                        ' master values. Pairs share an index, and the first empty
+                                        ' ChildFields entry ends the list.
                                         MRow.Item(ChildFields(fieldIndex)) = tblParent.Rows(gr.CurrentRowIndex)(MasterFields(fieldIndex))
                                     Else
                                         Exit For
@@ -335,7 +337,6 @@ Public Class DataGridComboBox : Inherits ComboBox
 
                 Dim p As New Pen(Color.White, 2)
                 canvas.FillRectangle(bBorder, ClientRectangle)
-                buttonColorValue = Color.LightBlue
                 ' A button 12 px wide, 3 px in from the right edge, with 3 px top and bottom
                 ' margins. Width 121 and Height 21 give (106, 3, 12, 15).
                 rctButton = New Rectangle(Width - 15, 3, 12, Height - 6)
@@ -344,6 +345,7 @@ Public Class DataGridComboBox : Inherits ComboBox
                 'points of combobox arrow
                 Dim oPntBottom As PointF
 
+                cPath.Dispose()
                 cPath = New GraphicsPath()
 
                 ' The points are recomputed on every paint so the arrow follows resizing.
@@ -360,6 +362,7 @@ Public Class DataGridComboBox : Inherits ComboBox
                 canvas.SmoothingMode = SmoothingMode.HighQuality
 
                 'combo's arrow color
+                bForeGround.Dispose()
                 If (DroppedDown) Then
                     bForeGround = New SolidBrush(SystemColors.HighlightText)
 
@@ -370,6 +373,8 @@ Public Class DataGridComboBox : Inherits ComboBox
 
                 'draw combos's arrow
                 canvas.FillPath(bForeGround, cPath)
+                canvas.Dispose()
+                p.Dispose()
 
             Case Else
                 Return

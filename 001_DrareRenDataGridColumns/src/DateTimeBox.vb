@@ -5,8 +5,8 @@ Imports System.Windows.Forms
 Public Class DateTimeBox
 
     ''' <summary>
-    ''' Set in ProcessKeyPreview and read by MoveCell when focus leaves; "" means leaving the
-    ''' control moves nothing.
+    ''' Set in ProcessKeyPreview, which then gives the grid the focus, and read by MoveCell when
+    ''' focus leaves; "" means leaving the control moves nothing.
     ''' </summary>
     Private endEditFrom As String = ""
     Private MovedInBox As Boolean = False
@@ -31,13 +31,15 @@ Public Class DateTimeBox
 
         Try
 
-            If box.forNavigation Then
+            ' Only a key's release (WM_KEYUP) is read, so a press counts once and a typed character
+            ' is never taken for a key.
+            If box.forNavigation AndAlso m.Msg = &H101 Then
 
                 Select Case CType(m.WParam, Int32)
 
                     Case Keys.Enter
 
-                        Finalize()
+                        BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         Dim dg As DataGrid = CType(Me.Parent, DataGrid)
                         Dim cell As DataGridCell = dg.CurrentCell
 
@@ -50,7 +52,7 @@ Public Class DateTimeBox
                         End If
 
                     Case Keys.Escape
-                        Finalize()
+                        BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         ' Clearing the value here means leaving the control after Escape keeps
                         ' the current cell.
                         endEditFrom = ""
@@ -60,13 +62,13 @@ Public Class DateTimeBox
                         Dim dg As DataGrid = CType(Me.Parent, DataGrid)
                         ' Up and PageUp end the edit only below the first row.
                         If dg.CurrentRowIndex > 0 Then
-                            Finalize()
+                            BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                             endEditFrom = "PGUP"
                         End If
 
                     Case Keys.PageDown
 
-                        Finalize()
+                        BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         endEditFrom = "PGDN"
 
                     Case Keys.End
@@ -78,10 +80,11 @@ Public Class DateTimeBox
                             If cell.ColumnNumber + 1 <> dg.VisibleColumnCount And _
                                  box.SelectionStart >= box.TextLength Then
 
-                                Finalize()
+                                BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 endEditFrom = "END"
                             End If
-                        ElseIf box.SelectionStart = 0 Then
+                            MovedInBox = False
+                        ElseIf box.SelectionStart >= box.TextLength Then
                             MovedInBox = True
                         End If
 
@@ -93,9 +96,10 @@ Public Class DateTimeBox
                             If cell.ColumnNumber > 0 And _
                                 box.SelectionStart = 0 Then
 
-                                Finalize()
+                                BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 endEditFrom = "HOME"
                             End If
+                            MovedInBox = False
                         ElseIf box.SelectionStart = 0 Then
                             MovedInBox = True
                         End If
@@ -110,7 +114,7 @@ Public Class DateTimeBox
                             If cell.ColumnNumber > 0 And _
                                box.SelectionStart = 0 Then
 
-                                Finalize()
+                                BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 endEditFrom = "LEFT"
                             End If
 
@@ -123,7 +127,7 @@ Public Class DateTimeBox
 
                         Dim dg As DataGrid = CType(Me.Parent, DataGrid)
                         If dg.CurrentRowIndex > 0 Then
-                            Finalize()
+                            BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                             endEditFrom = "UP"
                         End If
                     Case Keys.Right
@@ -132,7 +136,7 @@ Public Class DateTimeBox
                         ' a third press starts over.
                         If MovedInBox Then
                             If box.SelectionStart >= box.TextLength Then
-                                Finalize()
+                                BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 endEditFrom = "RIGHT"
 
                             End If
@@ -143,7 +147,7 @@ Public Class DateTimeBox
 
                         End If
                     Case Keys.Down
-                        Finalize()
+                        BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         endEditFrom = "DOWN"
 
                 End Select
@@ -215,6 +219,8 @@ Public Class DateTimeBox
 
             End If
         Catch ex As Exception
+            ' A move that could not be made is not kept for the next Leave.
+            endEditFrom = ""
         End Try
 
     End Sub

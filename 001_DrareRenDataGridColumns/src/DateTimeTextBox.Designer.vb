@@ -21,7 +21,8 @@ Partial Class DateTimeTextBox
         '
         'DateTimeTextBox
         '
-        oToolTip = New System.Windows.Forms.ToolTip
+        components = New System.ComponentModel.Container
+        oToolTip = New System.Windows.Forms.ToolTip(components)
 
         Me.ResumeLayout()
 

@@ -60,6 +60,7 @@ Public Class DateTimeTextBox
     Public ErrMessageNumericOnly As String = ""
     Public ErrMessageMaxMonths As String = ""
     Public ErrMessageMaxMinutes As String = ""
+    Public ErrMessageMaxSeconds As String = ""
     Public ErrMessageMaxHours As String = ""
     Public ErrMessageRightDay As String = ""
     Public ErrMessageYearsStart As String = ""
@@ -845,19 +846,21 @@ Public Class DateTimeTextBox
     End Sub
 
     Protected Overloads Overrides Sub OnGotFocus(ByVal e As EventArgs)
+        MyBase.OnGotFocus(e)
         ' This is the value OnLostFocus restores when the edit is rejected.
         OldValue = Text
 
     End Sub
 
     Protected Overloads Overrides Sub OnLostFocus(ByVal e As EventArgs)
+        MyBase.OnLostFocus(e)
 
         Dim intMonth As Integer
         Dim intDay As Integer
         Dim intYear As Integer
 
-        ' Any conversion failure, such as non-digit text, ends in the Catch with the text kept as
-        ' typed.
+        ' Any conversion failure, such as non-digit text, ends in the Catch, which rolls non-empty
+        ' text back.
         Try
 
 
@@ -937,6 +940,7 @@ Public Class DateTimeTextBox
             End If
 
         Catch
+            If Text.Length > 0 Then Text = OldValue
         End Try
     End Sub
 
@@ -944,6 +948,7 @@ Public Class DateTimeTextBox
     ''' Runs the full-length checks on every key release, even when the text did not change.
     ''' </summary>
     Protected Overloads Overrides Sub OnKeyUp(ByVal e As System.Windows.Forms.KeyEventArgs)
+        MyBase.OnKeyUp(e)
         Me.DateTimeTextBox_TextChanged(Me, e)
     End Sub
 
@@ -984,7 +989,7 @@ Public Class DateTimeTextBox
 
                 If (mvarStencil = Stencils.HHMMSS24 Or mvarStencil = Stencils.HHMMSS12) Then
                     If CInt(Text.Substring(6, 2)) > 59 Then
-                        ShowErrMessage(IIf(ErrMessageMaxMinutes = "", "Not more than 59 seconds!", ErrMessageMaxMinutes))
+                        ShowErrMessage(IIf(ErrMessageMaxSeconds = "", "Not more than 59 seconds!", ErrMessageMaxSeconds))
                     End If
                 End If
                 If mvarStencil = Stencils.DDMMYY Or mvarStencil = Stencils.DDMMYYYY Or mvarStencil = Stencils.MMDDYY Or mvarStencil = Stencils.MMDDYYYY Or mvarStencil = Stencils.YYYYMMDD Then
@@ -1060,6 +1065,7 @@ Public Class DateTimeTextBox
     End Sub
 
     Protected Overrides Sub OnKeyPress(ByVal e As System.Windows.Forms.KeyPressEventArgs)
+        MyBase.OnKeyPress(e)
         ' Exceptions from the handlers are swallowed, and e.Handled keeps whatever value it had
         ' when the exception occurred.
         Try

@@ -23,20 +23,23 @@ Public Class FractionBox
 
 
     ''' <summary>
-    ''' Always returns False, so every key still reaches the text box; this only records a move,
-    ''' which PerformMove applies when the control loses focus.
+    ''' Always returns False, so every key still reaches the text box; this only records a move at
+    ''' the key's release, and gives the grid the focus, so that PerformMove applies the move when
+    ''' the control loses it.
     ''' </summary>
     Protected Overrides Function ProcessKeyPreview( _
             ByRef m As Message) As Boolean
 
 
         Try
-            If box.forNavigation Then
+            ' Only a key's release (WM_KEYUP) is read, so a press counts once and a typed character
+            ' is never taken for a key.
+            If box.forNavigation AndAlso m.Msg = &H101 Then
                 Select Case m.WParam.ToInt32
 
                     ' Enter moves right, and on the last visible column moves down instead.
                     Case Keys.Enter
-                        Finalize()
+                        BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         Dim dg As DataGrid = CType(Parent, DataGrid)
                         Dim ce As DataGridCell = dg.CurrentCell
                         If (ce.ColumnNumber + 1 <> dg.VisibleColumnCount) Then
@@ -46,17 +49,17 @@ Public Class FractionBox
                         End If
                     ' Clears any pending move, so leaving after Escape keeps the current cell.
                     Case Keys.Escape
-                        Finalize()
+                        BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         move = ""
                     Case Keys.PageUp
                         Dim dg As DataGrid = CType(Parent, DataGrid)
                         ' Up and Page Up record nothing on the first row.
                         If dg.CurrentRowIndex > 0 Then
-                            Finalize()
+                            BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                             move = "PGUP"
                         End If
                     Case Keys.PageDown
-                        Finalize()
+                        BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         move = "PGDN"
                     Case Keys.End
                         If head Then
@@ -64,13 +67,14 @@ Public Class FractionBox
                             Dim ce As DataGridCell = dg.CurrentCell
                             If ce.ColumnNumber + 1 <> dg.VisibleColumnCount _
                               And box.SelectionStart >= box.TextLength Then
-                                Finalize()
+                                BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 move = "END"
                             End If
+                            head = False
                         Else
-                            ' The first press with the caret at 0 only arms head; the next Home or
-                            ' End press may leave the cell.
-                            If box.SelectionStart = 0 Then
+                            ' The first press with the caret at the end only arms head; the next End
+                            ' press may leave the cell.
+                            If box.SelectionStart >= box.TextLength Then
                                 head = True
                             End If
                         End If
@@ -79,9 +83,10 @@ Public Class FractionBox
                             Dim dg As DataGrid = CType(Parent, DataGrid)
                             Dim ce As DataGridCell = dg.CurrentCell
                             If ce.ColumnNumber > 0 And box.SelectionStart = 0 Then
-                                Finalize()
+                                BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 move = "HOME"
                             End If
+                            head = False
                         Else
                             If box.SelectionStart = 0 Then
                                 head = True
@@ -93,7 +98,7 @@ Public Class FractionBox
                             Dim ce As DataGridCell = dg.CurrentCell
                             If ce.ColumnNumber > 0 _
                               And box.SelectionStart = 0 Then
-                                Finalize()
+                                BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 move = "LEFT"
                             End If
                             ' Disarmed after the second press, whether or not the cell was left.
@@ -106,13 +111,13 @@ Public Class FractionBox
                     Case Keys.Up
                         Dim dg As DataGrid = CType(Parent, DataGrid)
                         If dg.CurrentRowIndex > 0 Then
-                            Finalize()
+                            BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                             move = "UP"
                         End If
                     Case Keys.Right
                         If head Then
                             If box.SelectionStart >= box.TextLength Then
-                                Finalize()
+                                BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 move = "RIGHT"
                             End If
                             head = False
@@ -122,7 +127,7 @@ Public Class FractionBox
                             End If
                         End If
                     Case Keys.Down
-                        Finalize()
+                        BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         move = "DOWN"
                 End Select
             End If
@@ -179,7 +184,8 @@ Public Class FractionBox
                 move = ""
             End If
         Catch ex As Exception
-
+            ' A move that could not be made is not kept for the next Leave.
+            move = ""
         End Try
     End Sub
 

@@ -155,17 +155,17 @@ Public Class FractionTextBox
 
 #Region "lostfocus"
     Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
-
+        MyBase.OnGotFocus(e)
         Text1 = MyBase.Text ' Oldval=Newval
     End Sub 'OnGotFocus
 
     Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
-
+        MyBase.OnLostFocus(e)
         Try
 
-            ' And binds tighter than Or. Incomplete non-empty text is always reverted, while empty
-            ' text is reverted only when notEmptyOnly is set.
-            If MyBase.Text.Length < DeleteCount And (MyBase.Text.Length > 0 Or mbnotContainNull And Text.Length = 0) Then
+            ' And binds tighter than Or. Non-empty text of the wrong length, short or long, is always
+            ' reverted, while empty text is reverted only when notEmptyOnly is set.
+            If MyBase.Text.Length <> DeleteCount And (MyBase.Text.Length > 0 Or mbnotContainNull And Text.Length = 0) Then
 
                 Me.Text = Text1
                 Exit Sub 'talis toxunan cut
@@ -227,6 +227,7 @@ Public Class FractionTextBox
 #End Region
 
     Protected Overrides Sub OnKeyUp(ByVal e As System.Windows.Forms.KeyEventArgs)
+        MyBase.OnKeyUp(e)
         ' Rerunning the counter update here keeps both counters right after caret moves by key,
         ' not only after text changes.
         FractionTextBox_TextChanged(Me, e)
@@ -287,7 +288,7 @@ Public Class FractionTextBox
 
                     If NewPos + FractionsCode(Length1 - 1, 1) < DeleteCount Then
 
-                        If MyBase.Text.Substring(NewPos + FractionsCode(Length1 - 1, 1) + 1, 1) <> DelimiterChar Then
+                        If MyBase.Text.Substring(NewPos + FractionsCode(Length1 - 1, 1), 1) <> DelimiterChar Then
 
                             ' Assigning Text raises TextChanged again, so this handler runs nested
                             ' before the loop continues.
@@ -368,7 +369,8 @@ Public Class FractionTextBox
     End Sub
 
     Private Sub fractionunit_initialize()
-        tooltip = New ToolTip()
+        components = New System.ComponentModel.Container()
+        tooltip = New ToolTip(components)
         'tooltip initialized ...
         Me.ResumeLayout() 'foureni bitir
     End Sub 'Init
@@ -376,7 +378,7 @@ Public Class FractionTextBox
 #Region "KeyPress" ' not overhang
 
     Protected Overrides Sub OnKeyPress(ByVal e As System.Windows.Forms.KeyPressEventArgs)
-
+        MyBase.OnKeyPress(e)
 
         ' A blank delimiter is replaced permanently on the first key press.
         If DelimiterChar = "" Then DelimiterChar = "-"

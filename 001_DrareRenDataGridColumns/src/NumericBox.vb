@@ -26,18 +26,19 @@ Public Class NumericBox
     End Sub
 
     ''' <summary>
-    ''' The switch runs only while box.forNavigation is True. The box clears it on every TextChanged
-    ''' and KeyUp, and it is set back to True after each preview. So the first message after a text
-    ''' change is not treated as navigation.
+    ''' The switch runs only for a key's release (WM_KEYUP) while box.forNavigation is True. The box
+    ''' clears it on every TextChanged and KeyUp, and it is set back to True after each preview. So a
+    ''' key that changed the text is not treated as navigation, and a typed character never is. A
+    ''' recorded move gives the grid the focus, and numbox_Leave then makes it.
     ''' </summary>
     Protected Overloads Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
         Try
-            If box.forNavigation Then
+            If box.forNavigation AndAlso m.Msg = &H101 Then
                 ' WParam is compared with Keys values, that is, with the virtual-key code.
                 Select Case m.WParam.ToInt32
 
                     Case Keys.Enter
-                        Me.Finalize()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         Dim g As DataGrid = CType(Me.Parent, DataGrid)
                         Dim cell As DataGridCell = g.CurrentCell
                         ' Enter moves right, except in the last visible column, where it moves
@@ -49,7 +50,7 @@ Public Class NumericBox
                         End If
 
                     Case Keys.Escape
-                        Me.Finalize()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         Me.msNavigation = ""
 
                     Case Keys.PageUp
@@ -57,12 +58,12 @@ Public Class NumericBox
 
                         ' Only below the first row.
                         If g.CurrentRowIndex > 0 Then
-                            Me.Finalize()
+                            Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                             Me.msNavigation = "PGUP"
                         End If
 
                     Case Keys.PageDown
-                        Me.Finalize()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         Me.msNavigation = "PGDN"
 
                     Case Keys.End
@@ -72,11 +73,12 @@ Public Class NumericBox
                             ' Leaves only when the current column is not the last visible one and
                             ' the caret is at the end of the text.
                             If cell.ColumnNumber + 1 <> g.VisibleColumnCount And Me.box.SelectionStart >= Me.box.TextLength Then
-                                Me.Finalize()
+                                Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 Me.msNavigation = "END"
                             End If
+                            Me.firstFlag = False
                         Else
-                            If Me.box.SelectionStart = 0 Then
+                            If Me.box.SelectionStart >= Me.box.TextLength Then
                                 Me.firstFlag = True
                             End If
                         End If
@@ -88,9 +90,10 @@ Public Class NumericBox
                             ' Leaves only when the current column is not the first one and the
                             ' caret is at the start of the text.
                             If cell.ColumnNumber > 0 And Me.box.SelectionStart = 0 Then
-                                Me.Finalize()
+                                Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 Me.msNavigation = "HOME"
                             End If
+                            Me.firstFlag = False
                         Else
                             If Me.box.SelectionStart = 0 Then
                                 Me.firstFlag = True
@@ -102,7 +105,7 @@ Public Class NumericBox
                             Dim g As DataGrid = CType(Me.Parent, DataGrid)
                             Dim cell As DataGridCell = g.CurrentCell
                             If cell.ColumnNumber > 0 And Me.box.SelectionStart = 0 Then
-                                Me.Finalize()
+                                Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 Me.msNavigation = "LEFT"
                             End If
                             Me.firstFlag = False
@@ -115,14 +118,14 @@ Public Class NumericBox
                     Case Keys.Up
                         Dim g As DataGrid = CType(Me.Parent, DataGrid)
                         If g.CurrentRowIndex > 0 Then
-                            Me.Finalize()
+                            Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                             Me.msNavigation = "UP"
                         End If
 
                     Case Keys.Right
                         If Me.firstFlag Then
                             If Me.box.SelectionStart >= Me.box.TextLength Then
-                                Me.Finalize()
+                                Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                                 Me.msNavigation = "RIGHT"
                             End If
                             Me.firstFlag = False
@@ -133,7 +136,7 @@ Public Class NumericBox
                         End If
 
                     Case Keys.Down
-                        Me.Finalize()
+                        Me.BeginInvoke(New MethodInvoker(AddressOf Parent.Focus))
                         Me.msNavigation = "DOWN"
                 End Select
             End If
@@ -190,7 +193,8 @@ Public Class NumericBox
                 Me.msNavigation = ""
             End If
         Catch ex As Exception
-
+            ' A move that could not be made is not kept for the next Leave.
+            Me.msNavigation = ""
         End Try
     End Sub
 End Class

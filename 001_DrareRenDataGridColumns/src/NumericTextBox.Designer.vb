@@ -16,7 +16,8 @@ Partial Class NumericTextBox
     End Sub
 
     Private Sub InitializeComponent()
-        toolTip = New System.Windows.Forms.ToolTip
+        components = New System.ComponentModel.Container
+        toolTip = New System.Windows.Forms.ToolTip(components)
         Me.ResumeLayout()
     End Sub
 

@@ -152,21 +152,23 @@ Public Class NumericTextBox
 
 #Region " Event Handlers "
     Protected Overrides Sub OnGotFocus(ByVal e As System.EventArgs)
+        MyBase.OnGotFocus(e)
         Me.TextLastGotFocus = Me.Text
     End Sub
 
     Protected Overrides Sub OnLostFocus(ByVal e As System.EventArgs)
+        MyBase.OnLostFocus(e)
         Try
-            If Me.MinValue <> 0 Then
-                ' The separator is replaced with "." before CDbl. Text that CDbl cannot convert,
-                ' such as empty text, throws and skips all remaining checks.
+            ' Empty text skips the range checks. The separator is replaced with "." before CDbl.
+            ' Other text that CDbl cannot convert throws and skips all remaining checks.
+            If Me.MinValue <> 0 And Me.Text <> "" Then
                 If CDbl(IIf(Me.DecimalSeparator = ".", Me.Text, Replace(Me.Text, Me.DecimalSeparator, "."))) < Me.MinValue Then
                     Me.Text = Me.TextLastGotFocus
                     Exit Sub
                 End If
             End If
 
-            If Me.MaxValue <> 0 Then
+            If Me.MaxValue <> 0 And Me.Text <> "" Then
                 If CDbl(IIf(Me.DecimalSeparator = ".", Me.Text, Replace(Me.Text, Me.DecimalSeparator, "."))) > Me.MaxValue Then
                     Me.Text = Me.TextLastGotFocus
                     Exit Sub
@@ -186,7 +188,7 @@ Public Class NumericTextBox
             End If
 
             If Me.notEmptyOnly Then
-                If CDbl(Me.Text) = 0 Then
+                If Me.Text = "" OrElse CDbl(Me.Text) = 0 Then
                     Me.Text = Me.TextLastGotFocus
                     Exit Sub
                 End If
@@ -197,6 +199,7 @@ Public Class NumericTextBox
     End Sub
 
     Protected Overrides Sub OnKeyUp(ByVal e As System.Windows.Forms.KeyEventArgs)
+        MyBase.OnKeyUp(e)
         ' Reruns the range checks after each key release as well as on TextChanged.
         Me.NumberBox_TextChanged(Me, e)
     End Sub
@@ -233,11 +236,13 @@ Public Class NumericTextBox
     End Sub
 
     Protected Overrides Sub OnKeyPress(ByVal e As System.Windows.Forms.KeyPressEventArgs)
+        MyBase.OnKeyPress(e)
         Try
             Me.toolTip.SetToolTip(Me, "")
 
-            ' Backspace always passes, before any rule is applied.
-            If e.KeyChar = Chr(Keys.Back) Then
+            ' Backspace and the other control keys (Enter, Escape, the clipboard shortcuts) always
+            ' pass, before any rule is applied.
+            If Char.IsControl(e.KeyChar) Then
                 e.Handled = False
                 Exit Sub
             End If
@@ -283,8 +288,9 @@ Public Class NumericTextBox
                 If Me.DecimalLength <> 0 And CInt(Me.EditControlSelectionPoint.Text) > 0 Then
                     ' Rejects a digit typed right of the separator once DecimalLength digits are
                     ' there. Example: "1.25" with DecimalLength 2 and the caret at 4 gives 2 >= 2
-                    ' and 4 > 2, so it is rejected.
-                    If Me.EditControlSelectionPointBefore.Text >= Me.DecimalLength And Me.SelectionStart > CInt(Me.EditControlSelectionPoint.Text) Then
+                    ' and 4 >= 2, so it is rejected, as it is with the caret at 2, just after the
+                    ' separator.
+                    If Me.EditControlSelectionPointBefore.Text >= Me.DecimalLength And Me.SelectionStart >= CInt(Me.EditControlSelectionPoint.Text) Then
                         e.Handled = True
                         ErrMesage(IIf(Me.ErrMessageDigits = "", "Please enter " & Me.DecimalLength & " digits after dot only", Me.ErrMessageDigits))
                         Exit Sub

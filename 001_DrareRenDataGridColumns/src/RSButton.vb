@@ -8,5 +8,6 @@ Public Class RSButton
     Protected Overloads Overrides Function ProcessKeyMessage(ByRef m As Message) As Boolean
         ' For key messages, WParam holds the key code.
         PreProcessKey = CType(m.WParam, System.IntPtr).ToInt32
+        Return MyBase.ProcessKeyMessage(m)
     End Function
 End Class

@@ -68,6 +68,10 @@ Public Class ControlTests
     Public Sub NumericTextBoxTakesDigitsOneSeparatorAndALeadingMinusOnly()
         Type(frm.num, "-1a2.3.-4")
         Assert.Equal("-12.34", frm.num.Text)
+        ' Control keys such as Ctrl+C and Enter pass with no error, so the pointer stays.
+        Cursor.Position = Point.Empty
+        Type(frm.num, ChrW(3) & ChrW(13))
+        Assert.Equal(("-12.34", Point.Empty), (frm.num.Text, Cursor.Position))
     End Sub
 
     <Fact>
@@ -101,6 +105,10 @@ Public Class ControlTests
         frm.num.Text = "0"
         frm.frac.Focus()
         Assert.Equal("20", frm.num.Text)
+        frm.num.Focus()
+        frm.num.Text = ""
+        frm.frac.Focus()
+        Assert.Equal("20", frm.num.Text)
     End Sub
 
     <Fact>
@@ -110,6 +118,9 @@ Public Class ControlTests
         frm.frac.Text = ""
         Type(frm.frac, "a1b")
         Assert.Equal("1", frm.frac.Text)
+        ' A full-length value gets the delimiter at each delimiter's place.
+        frm.frac.Text = "12/abcd/1y2"
+        Assert.Equal("12/abc//1y2", frm.frac.Text)
     End Sub
 
     <Fact>
@@ -118,6 +129,11 @@ Public Class ControlTests
         frm.frac.Focus()
         frm.frac.SelectAll()
         Type(frm.frac, "12ab")
+        frm.num.Focus()
+        Assert.Equal("10/abc/X1y2", frm.frac.Text)
+        frm.frac.Focus()
+        frm.frac.SelectionStart = frm.frac.TextLength
+        Type(frm.frac, "/")
         frm.num.Focus()
         Assert.Equal("10/abc/X1y2", frm.frac.Text)
     End Sub
@@ -144,15 +160,35 @@ Public Class ControlTests
         Assert.Equal("23:59:59", frm.dat.Text)
     End Sub
 
-    <Fact>
-    Public Sub BoxInTheGridMovesTheCurrentCellDownWhenLeft()
+    ' Opens the box of a grid cell, as a click on the cell does.
+    Private Function EditCell(ByVal row As Integer, ByVal col As Integer) As TextBox
         frm.grid.Focus()
-        frm.grid.CurrentCell = New DataGridCell(0, 0)
-        frm.grid.BeginEdit(frm.grid.TableStyles(0).GridColumnStyles(0), 0)
-        Assert.Same(frm.grid, frm.numBox.Parent)
-        Press(frm.numBox.box, Keys.Down)
-        frm.num.Focus()
-        Assert.Equal(1, frm.grid.CurrentCell.RowNumber)
+        frm.grid.CurrentCell = New DataGridCell(row, col)
+        frm.grid.BeginEdit(frm.grid.TableStyles(0).GridColumnStyles(col), row)
+        Return {frm.numBox.box, frm.fracBox.box, frm.dateBox.box}(col)
+    End Function
+
+    <Fact>
+    Public Sub BoxesInTheGridEndTheEditAndMoveTheCurrentCellByKey()
+        For col As Integer = 0 To 2
+            Dim box As TextBox = EditCell(0, col)
+            Assert.Same(frm.grid, box.Parent.Parent)
+            Press(box, Keys.Down)
+            Application.DoEvents()
+            Assert.Equal((1, col), (frm.grid.CurrentCell.RowNumber, frm.grid.CurrentCell.ColumnNumber))
+            ' A typed "(" shares Down's code but is no key: leaving then moves nothing.
+            box = EditCell(1, col)
+            Send(box, &H100, Keys.D9)
+            Type(box, "(")
+            Send(box, &H101, Keys.D9)
+            frm.num.Focus()
+            Assert.Equal(1, frm.grid.CurrentCell.RowNumber)
+        Next
+        ' End twice at the end of the text goes to the last column.
+        Press(EditCell(0, 0), Keys.End)
+        Press(frm.numBox.box, Keys.End)
+        Application.DoEvents()
+        Assert.Equal(2, frm.grid.CurrentCell.ColumnNumber)
     End Sub
 
     <Fact>
@@ -167,7 +203,7 @@ Public Class ControlTests
         frm.dateBox.box.Text = ""
         Type(frm.dateBox.box, "05062024")
         Press(frm.dateBox.box, Keys.Down)
-        frm.num.Focus()
+        Application.DoEvents()
         Assert.Equal(("05/06/2024", 1), (CStr(frm.grid(0, 2)), frm.grid.CurrentCell.RowNumber))
         Click(frm.dateBox.AMPM)
         Assert.Equal("PM", frm.dateBox.AMPM.Text)
@@ -176,9 +212,35 @@ Public Class ControlTests
     End Sub
 
     <Fact>
+    Public Sub TextBoxesRaiseTheirKeyAndFocusEvents()
+        Dim seen As New List(Of String)
+        frm.edit.Focus()
+        For Each box As TextBox In {frm.num, frm.frac, frm.dat}
+            Dim events As New List(Of String)
+            AddHandler box.GotFocus, Sub() events.Add("GotFocus")
+            AddHandler box.KeyPress, Sub() events.Add("KeyPress")
+            AddHandler box.KeyUp, Sub() events.Add("KeyUp")
+            AddHandler box.LostFocus, Sub() events.Add("LostFocus")
+            Type(box, "1")
+            Send(box, &H101, Keys.D1)
+            frm.edit.Focus()
+            seen.Add(String.Join(" ", events))
+        Next
+        Assert.Equal(Enumerable.Repeat("GotFocus KeyPress KeyUp LostFocus", 3), seen)
+    End Sub
+
+    <Fact>
     Public Sub ComboBoxCompletesTypedTextToAListEntry()
         Type(frm.combo, "b")
         Assert.Equal("Blue", frm.combo.Text)
+        ' A box entered before it has a list takes the list it gets later.
+        Dim late As New DataGridComboBox With {.DisplayMember = "Name"}
+        frm.Controls.Add(late)
+        late.Focus()
+        late.DataSource = frm.combo.DataSource
+        frm.num.Focus()
+        Type(late, "g")
+        Assert.Equal("Green", late.Text)
     End Sub
 
     <Fact>
@@ -201,6 +263,27 @@ Public Class ControlTests
                                                             Press(dlg.DataGrid1, Keys.Escape)
                                                         End Sub)
         Assert.Equal("Cyan", frm.combo.Text)
+    End Sub
+
+    <Fact>
+    Public Sub LookupEditGivesOnlyTheEditedRowTheMasterValues()
+        Dim master As New DataSet
+        master.Tables.Add("Master").Columns.Add("Id")
+        master.Tables(0).Rows.Add("M1")
+        Dim lookup As DataTable = CType(frm.combo.DataSource, DataTable)
+        lookup.AcceptChanges()
+        Dim host As New DataGrid With {.DataSource = master, .DataMember = "Master"}
+        Dim combo As New DataGridComboBox With {.DisplayMember = "Name", .ValueMember = "Code", .DataSource = lookup}
+        combo.ChildFields(0) = "Letters"
+        combo.MasterFields(0) = "Id"
+        host.Controls.Add(combo)
+        frm.Controls.Add(host)
+        combo.Focus()
+        WithLookup(Sub() Press(combo, Keys.Insert), Sub(dlg)
+                                                        dlg.Tbl.Rows(1)("Name") = "Blau"
+                                                        Click(dlg.btnCancel)
+                                                    End Sub)
+        Assert.Equal({"5", "M1", "4", "5"}, lookup.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Letters"))))
     End Sub
 
     <Fact>
