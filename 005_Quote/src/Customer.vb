@@ -31,6 +31,8 @@ Friend Class Customer
             mReturnValue = ResultsGrid.Item(ResultsGrid.CurrentCell.RowNumber, mColNumber).ToString
         Catch exp As Exception
             MsgBox(exp.Message)
+            ' With no row chosen the dialog stays open.
+            Me.DialogResult = Windows.Forms.DialogResult.None
         End Try
     End Sub
     ''' <summary>

@@ -32,6 +32,7 @@ Public Class ExpertSearch
         ds = Nothing
         da = Nothing
         frm.ShowDialog()
+        frm.Dispose()
         If frm.DialogResult = Windows.Forms.DialogResult.OK Then
             mFieldValue = frm.ReturnValue
             Return True
@@ -57,6 +58,7 @@ Public Class ExpertSearch
         ds = Nothing
         da = Nothing
         frm.ShowDialog()
+        frm.Dispose()
         If frm.DialogResult = Windows.Forms.DialogResult.OK Then
             mFieldValue = frm.ReturnValue
             Return True

@@ -108,11 +108,15 @@ Public Class Form4
 	End Sub
 
 	Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
-		Me.BindingContext(DsProd1, "ProductList").RemoveAt(Me.BindingContext(DsProd1, "ProductList").Position)
-		' Without a table name, Update uses the "Table" mapping to ProductList; the delete
-		' matches every original column value, so a row changed elsewhere raises a concurrency
-		' error.
-		daProd1.Update(DsProd1)
+		Try
+			Me.BindingContext(DsProd1, "ProductList").RemoveAt(Me.BindingContext(DsProd1, "ProductList").Position)
+			' Without a table name, Update uses the "Table" mapping to ProductList; the delete
+			' matches every original column value, so a row changed elsewhere raises a concurrency
+			' error, shown below.
+			daProd1.Update(DsProd1)
+		Catch exc As Exception
+			MsgBox(exc.Message & vbNewLine & "Deleting failed!", , "Error")
+		End Try
 	End Sub
 
 End Class

@@ -71,7 +71,7 @@ Public Class FrmMain
         Col4.ColumnName = "SRP"
         Col4.Caption = "SRP"
 
-        Col5.ReadOnly = True
+        Col4.ReadOnly = True
         Tbl.Columns.Add(Col4)
         Col5.DataType = Type.GetType("System.Decimal")
         Col5.ColumnName = "Total"
@@ -96,6 +96,7 @@ Public Class FrmMain
         Dim frm As Main
         frm = New Main
         frm.Show()
+        cn.Close()
         Me.Close()
     End Sub
 
@@ -245,6 +246,7 @@ Public Class FrmMain
 
             FormatGrid()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OKOnly, "Error")
         End Try
     End Sub
 
@@ -372,7 +374,7 @@ Public Class FrmMain
             cm.Refresh()
             MsgBox("Record deleted.", MsgBoxStyle.OKOnly, "Delete")
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.OKOnly, "Error")
         End Try
 
 
@@ -421,16 +423,19 @@ Public Class FrmMain
                 Dim cmdBuilder As OleDbCommandBuilder = New OleDbCommandBuilder(daDoc)
                 daDoc.Update(ds, "QuoteDoc")
 
+
+
+                MsgBox("Record has been updated successfully.")
+
+
+                Dim irow As Integer = Tbl.Rows.Count - 1
+
+
+                MsgBox("Record Updated!", MsgBoxStyle.OKOnly, "Update")
+            Else
+                ' Boxes that no Find bound, as after New, change no row, so nothing is written.
+                MsgBox("No changes were saved.", MsgBoxStyle.OKOnly, "Update")
             End If
-
-
-            MsgBox("Record has been updated successfully.")
-
-
-            Dim irow As Integer = Tbl.Rows.Count - 1
-
-
-            MsgBox("Record Updated!", MsgBoxStyle.OKOnly, "Update")
         Catch ex As Exception
 
             MsgBox(ex.Message, MsgBoxStyle.OKOnly, "Error")

@@ -63,6 +63,10 @@ Public Class ProductsTests
         frm.btnLast.PerformClick()
         frm.btnDelete.PerformClick()
         Assert.Equal({"P100"}, Query("SELECT ProductID FROM ProductList").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        ' With nothing shown after New, Delete says it failed and removes nothing.
+        frm.btnNew.PerformClick()
+        Assert.EndsWith("Deleting failed!", Dialogs(AddressOf frm.btnDelete.PerformClick).Single())
+        Assert.Equal(1, Query("SELECT * FROM ProductList").Rows.Count)
     End Sub
 
     <Fact>

@@ -179,6 +179,10 @@ Public Class QuotationTests
         Assert.Equal({"Record has been updated successfully.", "Record Updated!"}, Dialogs(AddressOf frm.btnEdit.PerformClick))
         Assert.Equal({20D, 56.2D}, Query("SELECT Discount, QuoteTotal FROM QuoteDoc WHERE Reference = 'Q-1'").Rows(0).ItemArray.Select(Function(v) CDec(v)))
         Assert.Equal(10D, CDec(Query("SELECT Discount FROM QuoteDoc WHERE Reference = 'Q-2'").Rows(0)(0)))
+        ' A new quote is no stored row: Update saves nothing and says so.
+        NewQuote("Q-9")
+        Assert.Equal({"No changes were saved."}, Dialogs(AddressOf frm.btnEdit.PerformClick))
+        Assert.Equal(2, Query("SELECT * FROM QuoteDoc").Rows.Count)
     End Sub
 
     <Fact>
@@ -197,6 +201,7 @@ Public Class QuotationTests
 
     <Fact>
     Public Sub DeleteRemovesOnlyTheShownQuote()
+        Assert.NotEqual("Record deleted.", Dialogs(AddressOf frm.btnDel.PerformClick).Single())
         Stored("Q-1", 2, 1)
         Stored("Q-2", 4)
         Stored("Q-3", 1, 1, 1)
