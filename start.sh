@@ -7,7 +7,7 @@ if [ -n "$1" ]; then
   exe="$here/examples/$1/bin/Debug/net48/$1.exe"
 else
   db="${QUOTE_DATA_DIR:-$PWD}/Quotation.mdb"
-  [ -f "$db" ] || sqlite3 "$db" < "$here/005_Quote/src/Quotation.sql"
-  exe="$here/005_Quote/src/bin/Debug/net48/Quote.exe"
+  [ -f "$db" ] || sqlite3 "$db" < "$here/Quote/Quotation.sql"
+  exe="$here/Quote/bin/Debug/net48/Quote.exe"
 fi
 if [ -z "$DISPLAY" ]; then exec xvfb-run -a mono "$exe"; else exec mono "$exe"; fi
