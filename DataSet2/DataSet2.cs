@@ -100,8 +100,7 @@ namespace Quote
 			{
 				get
 				{
-					int result = Rows.Count;
-					return result;
+					return Rows.Count;
 				}
 			}
 
@@ -109,8 +108,7 @@ namespace Quote
 			{
 				get
 				{
-					DataColumn result = columnDiscount;
-					return result;
+					return columnDiscount;
 				}
 			}
 
@@ -118,8 +116,7 @@ namespace Quote
 			{
 				get
 				{
-					DataColumn result = columnProductID;
-					return result;
+					return columnProductID;
 				}
 			}
 
@@ -127,8 +124,7 @@ namespace Quote
 			{
 				get
 				{
-					DataColumn result = columnQty;
-					return result;
+					return columnQty;
 				}
 			}
 
@@ -136,8 +132,7 @@ namespace Quote
 			{
 				get
 				{
-					DataColumn result = columnSeqID;
-					return result;
+					return columnSeqID;
 				}
 			}
 
@@ -145,8 +140,7 @@ namespace Quote
 			{
 				get
 				{
-					QuoteTranRow result = (QuoteTranRow)Rows[index];
-					return result;
+					return (QuoteTranRow)Rows[index];
 				}
 			}
 
@@ -207,17 +201,15 @@ namespace Quote
 			/// </summary>
 			public QuoteTranRow FindBySeqID(string SeqID)
 			{
-				QuoteTranRow result = (QuoteTranRow)Rows.Find(new object[]
+				return (QuoteTranRow)Rows.Find(new object[]
 				{
 					SeqID
 				});
-				return result;
 			}
 
 			public IEnumerator GetEnumerator()
 			{
-				IEnumerator result = Rows.GetEnumerator();
-				return result;
+				return Rows.GetEnumerator();
 			}
 
 			/// <summary>
@@ -228,14 +220,12 @@ namespace Quote
 			{
 				QuoteTranDataTable quoteTranDataTable = (QuoteTranDataTable)base.Clone();
 				quoteTranDataTable.InitVars();
-				DataTable result = quoteTranDataTable;
-				return result;
+				return quoteTranDataTable;
 			}
 
 			protected override DataTable CreateInstance()
 			{
-				DataTable result = new QuoteTranDataTable();
-				return result;
+				return new QuoteTranDataTable();
 			}
 
 			/// <summary>
@@ -270,20 +260,17 @@ namespace Quote
 
 			public QuoteTranRow NewQuoteTranRow()
 			{
-				QuoteTranRow result = (QuoteTranRow)NewRow();
-				return result;
+				return (QuoteTranRow)NewRow();
 			}
 
 			protected override DataRow NewRowFromBuilder(DataRowBuilder builder)
 			{
-				DataRow result = new QuoteTranRow(builder);
-				return result;
+				return new QuoteTranRow(builder);
 			}
 
 			protected override Type GetRowType()
 			{
-				Type result = typeof(QuoteTranRow);
-				return result;
+				return typeof(QuoteTranRow);
 			}
 
 			/// <summary>
@@ -349,18 +336,14 @@ namespace Quote
 			{
 				get
 				{
-					decimal result;
 					try
 					{
-						result = Conversions.ToDecimal(this[tableQuoteTran.DiscountColumn]);
+						return Conversions.ToDecimal(this[tableQuoteTran.DiscountColumn]);
 					}
 					catch (InvalidCastException ex)
 					{
-						ProjectData.SetProjectError(ex);
-						InvalidCastException innerException = ex;
-						throw new StrongTypingException("Cannot get value because it is DBNull.", innerException);
+						throw new StrongTypingException("Cannot get value because it is DBNull.", ex);
 					}
-					return result;
 				}
 				set
 				{
@@ -372,18 +355,14 @@ namespace Quote
 			{
 				get
 				{
-					string result;
 					try
 					{
-						result = Conversions.ToString(this[tableQuoteTran.ProductIDColumn]);
+						return Conversions.ToString(this[tableQuoteTran.ProductIDColumn]);
 					}
 					catch (InvalidCastException ex)
 					{
-						ProjectData.SetProjectError(ex);
-						InvalidCastException innerException = ex;
-						throw new StrongTypingException("Cannot get value because it is DBNull.", innerException);
+						throw new StrongTypingException("Cannot get value because it is DBNull.", ex);
 					}
-					return result;
 				}
 				set
 				{
@@ -395,18 +374,14 @@ namespace Quote
 			{
 				get
 				{
-					int result;
 					try
 					{
-						result = Conversions.ToInteger(this[tableQuoteTran.QtyColumn]);
+						return Conversions.ToInteger(this[tableQuoteTran.QtyColumn]);
 					}
 					catch (InvalidCastException ex)
 					{
-						ProjectData.SetProjectError(ex);
-						InvalidCastException innerException = ex;
-						throw new StrongTypingException("Cannot get value because it is DBNull.", innerException);
+						throw new StrongTypingException("Cannot get value because it is DBNull.", ex);
 					}
-					return result;
 				}
 				set
 				{
@@ -421,8 +396,7 @@ namespace Quote
 			{
 				get
 				{
-					string result = Conversions.ToString(this[tableQuoteTran.SeqIDColumn]);
-					return result;
+					return Conversions.ToString(this[tableQuoteTran.SeqIDColumn]);
 				}
 				set
 				{
@@ -441,35 +415,32 @@ namespace Quote
 
 			public bool IsDiscountNull()
 			{
-				bool result = IsNull(tableQuoteTran.DiscountColumn);
-				return result;
+				return IsNull(tableQuoteTran.DiscountColumn);
 			}
 
 			public void SetDiscountNull()
 			{
-				this[tableQuoteTran.DiscountColumn] = RuntimeHelpers.GetObjectValue(Convert.DBNull);
+				this[tableQuoteTran.DiscountColumn] = Convert.DBNull;
 			}
 
 			public bool IsProductIDNull()
 			{
-				bool result = IsNull(tableQuoteTran.ProductIDColumn);
-				return result;
+				return IsNull(tableQuoteTran.ProductIDColumn);
 			}
 
 			public void SetProductIDNull()
 			{
-				this[tableQuoteTran.ProductIDColumn] = RuntimeHelpers.GetObjectValue(Convert.DBNull);
+				this[tableQuoteTran.ProductIDColumn] = Convert.DBNull;
 			}
 
 			public bool IsQtyNull()
 			{
-				bool result = IsNull(tableQuoteTran.QtyColumn);
-				return result;
+				return IsNull(tableQuoteTran.QtyColumn);
 			}
 
 			public void SetQtyNull()
 			{
-				this[tableQuoteTran.QtyColumn] = RuntimeHelpers.GetObjectValue(Convert.DBNull);
+				this[tableQuoteTran.QtyColumn] = Convert.DBNull;
 			}
 		}
 
@@ -484,8 +455,7 @@ namespace Quote
 			{
 				get
 				{
-					QuoteTranRow result = eventRow;
-					return result;
+					return eventRow;
 				}
 			}
 
@@ -493,8 +463,7 @@ namespace Quote
 			{
 				get
 				{
-					DataRowAction result = eventAction;
-					return result;
+					return eventAction;
 				}
 			}
 
@@ -513,8 +482,7 @@ namespace Quote
 		{
 			get
 			{
-				QuoteTranDataTable result = tableQuoteTran;
-				return result;
+				return tableQuoteTran;
 			}
 		}
 
@@ -570,8 +538,7 @@ namespace Quote
 		{
 			DataSet2 dataSet = (DataSet2)base.Clone();
 			dataSet.InitVars();
-			DataSet result = dataSet;
-			return result;
+			return dataSet;
 		}
 
 		/// <summary>
@@ -580,14 +547,12 @@ namespace Quote
 		/// </summary>
 		protected override bool ShouldSerializeTables()
 		{
-			bool result = false;
-			return result;
+			return false;
 		}
 
 		protected override bool ShouldSerializeRelations()
 		{
-			bool result = false;
-			return result;
+			return false;
 		}
 
 		protected override void ReadXmlSerializable(XmlReader reader)
@@ -620,8 +585,7 @@ namespace Quote
 			MemoryStream memoryStream = new MemoryStream();
 			WriteXmlSchema(new XmlTextWriter(memoryStream, null));
 			memoryStream.Position = 0L;
-			XmlSchema result = XmlSchema.Read(new XmlTextReader(memoryStream), null);
-			return result;
+			return XmlSchema.Read(new XmlTextReader(memoryStream), null);
 		}
 
 		internal void InitVars()
@@ -650,8 +614,7 @@ namespace Quote
 
 		private bool ShouldSerializeQuoteTran()
 		{
-			bool result = false;
-			return result;
+			return false;
 		}
 
 		private void SchemaChanged(object sender, CollectionChangeEventArgs e)
