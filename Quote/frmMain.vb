@@ -89,9 +89,9 @@ Public Class FrmMain
         Col6.ReadOnly = True
         Tbl.Columns.Add(Col6)
 
-        DataGrid1.DataSource() = Tbl
+        DataGrid1.DataSource = Tbl
     End Sub
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
+    Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         'return to the main form
         Dim frm As Main
         frm = New Main
@@ -266,15 +266,15 @@ Public Class FrmMain
             ' every QuoteTran Reference must have a matching QuoteDoc row, or this throws.
             ' The relation and the bindings stay in ds from an earlier Find, so they are made once.
             If ds.Relations("DocTran") Is Nothing Then
-            ds.Relations.Add("DocTran", ds.Tables("QuoteDoc").Columns("Reference"), ds.Tables("QuoteTran").Columns("Reference"))
+                ds.Relations.Add("DocTran", ds.Tables("QuoteDoc").Columns("Reference"), ds.Tables("QuoteTran").Columns("Reference"))
 
-            txtRef.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "Reference")
-            dtpQuote.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "QuoteDate")
-            cmbTerms.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "TermsID")
-            txtCustomer.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "CustomerID")
-            txtdiscount.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "Discount")
-            txtspldiscount.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "SplDiscount")
-            txtgrand.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "QuoteTotal")
+                txtRef.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "Reference")
+                dtpQuote.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "QuoteDate")
+                cmbTerms.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "TermsID")
+                txtCustomer.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "CustomerID")
+                txtdiscount.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "Discount")
+                txtspldiscount.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "SplDiscount")
+                txtgrand.DataBindings.Add("Text", ds.Tables("QuoteDoc"), "QuoteTotal")
             End If
 
             DataGrid1.DataSource = ds.Tables("QuoteDoc")
@@ -295,7 +295,6 @@ Public Class FrmMain
         btnFirst.Enabled = True
         btnnext.Enabled = True
         btnprevious.Enabled = True
-        btnnext.Enabled = True
         btnlast.Enabled = True
     End Sub
 
@@ -342,9 +341,8 @@ Public Class FrmMain
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim bResults As Boolean = True 'open dialog to select customer name 
-        Dim dlg As New ExpertSearch
-        If dlg.Execute("Select * from CustomerName", cn, 0) = bResults Then
+        Dim dlg As New ExpertSearch 'open dialog to select customer name
+        If dlg.Execute("Select * from CustomerName", cn, 0) Then
             txtCustomer.Text = dlg.FieldValue
 
         End If
@@ -426,9 +424,6 @@ Public Class FrmMain
 
 
                 MsgBox("Record has been updated successfully.")
-
-
-                Dim irow As Integer = Tbl.Rows.Count - 1
 
 
                 MsgBox("Record Updated!", MsgBoxStyle.OKOnly, "Update")
