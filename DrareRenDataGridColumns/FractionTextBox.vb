@@ -15,7 +15,7 @@ Public Class FractionTextBox
     ''' Value at focus time. OnLostFocus puts it back when the new text is incomplete or has a part
     ''' of the wrong type.
     ''' </summary>
-    Private Text1 As String = "" ' help
+    Private TextLastGotFocus As String = ""
     Private miDelimiterChar As String = "/" ' property
 
     Property DelimiterChar() As String
@@ -156,7 +156,7 @@ Public Class FractionTextBox
 #Region "lostfocus"
     Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
         MyBase.OnGotFocus(e)
-        Text1 = MyBase.Text ' Oldval=Newval
+        TextLastGotFocus = MyBase.Text
     End Sub 'OnGotFocus
 
     Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
@@ -167,7 +167,7 @@ Public Class FractionTextBox
             ' reverted, while empty text is reverted only when notEmptyOnly is set.
             If MyBase.Text.Length <> DeleteCount And (MyBase.Text.Length > 0 Or mbnotContainNull And Text.Length = 0) Then
 
-                Me.Text = Text1
+                Me.Text = TextLastGotFocus
                 Exit Sub 'talis toxunan cut
             End If
 
@@ -210,7 +210,7 @@ Public Class FractionTextBox
                 End Select
 
                 ' The first part that fails reverts the whole value and stops checking.
-                If LenControl = False Then Me.Text = Text1 : Exit Sub
+                If LenControl = False Then Me.Text = TextLastGotFocus : Exit Sub
 
                 ' Row 5 exists in the array, so looking one row ahead is in range even for the
                 ' fifth part.
@@ -254,14 +254,13 @@ Public Class FractionTextBox
             DelimiterSymbolCount.Height = Me.Height
             DelimiterSymbolCount.Visible = True
 
-            ' This local shadows the Text1 field, so the restore value is not touched here.
-            Dim Text1 As String = Mid(MyBase.[Text], 1, MyBase.SelectionStart)
+            Dim TextBeforeCaret As String = Mid(MyBase.[Text], 1, MyBase.SelectionStart)
             Length1 = 1
             LDeleteCount1 = 0
 
             Do
 
-                LDeleteCount1 = InStr(Mid(Text1, Length1), DelimiterChar)
+                LDeleteCount1 = InStr(Mid(TextBeforeCaret, Length1), DelimiterChar)
                 ' InStr is 1-based within the remaining text, so adding its result moves Length1
                 ' just past the delimiter found.
                 If LDeleteCount1 > 0 Then DelimiterSymbolCount.Text += 1 : Length1 += LDeleteCount1 Else Exit Do

@@ -251,19 +251,19 @@ Public Class NumericTextBox
                 Me.DecimalSeparator = "."
             End If
 
-            Me.EditControlSelectionPointBefore.Text = 0
-            Me.EditControlSelectionPoint.Text = -1
+            Me.EditControlSelectionPointBefore.Position = 0
+            Me.EditControlSelectionPoint.Position = -1
 
             Try
                 ' Before holds the number of characters after the last separator left of the
                 ' caret, or TextLength when there is none. Example: "12.345" with the caret at 6
                 ' gives 6 - 2 - 1 = 3. The other value holds the 1-based position of the
                 ' separator, or 0.
-                Me.EditControlSelectionPointBefore.Text = Me.TextLength - Mid(Me.Text, 1, Me.SelectionStart).LastIndexOf(Me.DecimalSeparator) - 1
-                Me.EditControlSelectionPoint.Text = InStr(Me.Text, Me.DecimalSeparator)
+                Me.EditControlSelectionPointBefore.Position = Me.TextLength - Mid(Me.Text, 1, Me.SelectionStart).LastIndexOf(Me.DecimalSeparator) - 1
+                Me.EditControlSelectionPoint.Position = InStr(Me.Text, Me.DecimalSeparator)
             Catch GotVarErrors As Exception
-                Me.EditControlSelectionPointBefore.Text = -1
-                Me.EditControlSelectionPoint.Text = 0
+                Me.EditControlSelectionPointBefore.Position = -1
+                Me.EditControlSelectionPoint.Position = 0
             End Try
 
             ' Delimiter Char
@@ -285,12 +285,12 @@ Public Class NumericTextBox
             End If
 
             If e.KeyChar <> Me.DecimalSeparator Then
-                If Me.DecimalLength <> 0 And CInt(Me.EditControlSelectionPoint.Text) > 0 Then
+                If Me.DecimalLength <> 0 And Me.EditControlSelectionPoint.Position > 0 Then
                     ' Rejects a digit typed right of the separator once DecimalLength digits are
                     ' there. Example: "1.25" with DecimalLength 2 and the caret at 4 gives 2 >= 2
                     ' and 4 >= 2, so it is rejected, as it is with the caret at 2, just after the
                     ' separator.
-                    If Me.EditControlSelectionPointBefore.Text >= Me.DecimalLength And Me.SelectionStart >= CInt(Me.EditControlSelectionPoint.Text) Then
+                    If Me.EditControlSelectionPointBefore.Position >= Me.DecimalLength And Me.SelectionStart >= Me.EditControlSelectionPoint.Position Then
                         e.Handled = True
                         ErrMesage(IIf(Me.ErrMessageDigits = "", "Please enter " & Me.DecimalLength & " digits after dot only", Me.ErrMessageDigits))
                         Exit Sub
@@ -349,11 +349,11 @@ Public Class NumericTextBox
     End Sub
 
     ''' <summary>
-    ''' Only the Text field is used in this class. It holds integer positions, not text.
+    ''' Only the Position field is used in this class.
     ''' </summary>
     Private Structure SelectionPointInfo
 
-        Public Text As Integer
+        Public Position As Integer
         Public BackColor As System.Drawing.Color
         Public ForeColor As System.Drawing.Color
         Public Enabled As Boolean
@@ -363,7 +363,7 @@ Public Class NumericTextBox
 
         Public Sub New(ByVal String1 As Integer)
 
-            Me.Text = String1
+            Me.Position = String1
 
         End Sub
 

@@ -7,7 +7,7 @@ Public Class RSButton
     Public PreProcessKey As Integer = 0
     Protected Overloads Overrides Function ProcessKeyMessage(ByRef m As Message) As Boolean
         ' For key messages, WParam holds the key code.
-        PreProcessKey = CType(m.WParam, System.IntPtr).ToInt32
+        PreProcessKey = m.WParam.ToInt32
         Return MyBase.ProcessKeyMessage(m)
     End Function
 End Class

@@ -22,7 +22,7 @@ Public Class RSPicture
 
        Protected Overrides Function ProcessKeyMessage(ByRef m As System.Windows.Forms.Message) As Boolean
            ' ToInt32 throws OverflowException if WParam exceeds the Int32 range.
-           PreProcessKey = CType(m.WParam, IntPtr).ToInt32()
+           PreProcessKey = m.WParam.ToInt32()
        End Function
 
 #End Region

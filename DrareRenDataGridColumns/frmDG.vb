@@ -567,8 +567,7 @@ Public Class frmDG
     ''' </summary>
     Private Function ImageFromString(ByVal StringImage As String) As Image
         Dim convert As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
-        Dim statByte() As Byte = New Byte(StringImage.Length - 1) {}
-        statByte = convert.GetBytes(StringImage.ToCharArray)
+        Dim statByte() As Byte = convert.GetBytes(StringImage.ToCharArray)
         ' The MemoryStream is left open because Image.FromStream needs its stream for the lifetime
         ' of the image.
         ImageFromString = Image.FromStream(New IO.MemoryStream(statByte))
