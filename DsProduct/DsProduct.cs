@@ -97,8 +97,7 @@ namespace Quote
         {
             DsProduct product = (DsProduct) base.Clone();
             product.InitVars();
-            DataSet set = product;
-            return set;
+            return product;
         }
 
         /// <summary>
@@ -562,16 +561,14 @@ namespace Quote
             {
                 get
                 {
-                    string str;
                     try
                     {
-                        str = (string) this[this.tableProductList.DimensionsColumn];
+                        return (string) this[this.tableProductList.DimensionsColumn];
                     }
                     catch (InvalidCastException exception)
                     {
                         throw new StrongTypingException("Cannot get value because it is DBNull.", exception);
                     }
-                    return str;
                 }
                 set
                 {
@@ -583,18 +580,16 @@ namespace Quote
             {
                 get
                 {
-                    decimal num;
                     try
                     {
                         // Price is a decimal value type, so a null cell cannot be returned and
                         // causes the exception below instead.
-                        num = (decimal) this[this.tableProductList.PriceColumn];
+                        return (decimal) this[this.tableProductList.PriceColumn];
                     }
                     catch (InvalidCastException exception)
                     {
                         throw new StrongTypingException("Cannot get value because it is DBNull.", exception);
                     }
-                    return num;
                 }
                 set
                 {
@@ -606,16 +601,14 @@ namespace Quote
             {
                 get
                 {
-                    string str;
                     try
                     {
-                        str = (string) this[this.tableProductList.Product_TypeColumn];
+                        return (string) this[this.tableProductList.Product_TypeColumn];
                     }
                     catch (InvalidCastException exception)
                     {
                         throw new StrongTypingException("Cannot get value because it is DBNull.", exception);
                     }
-                    return str;
                 }
                 set
                 {
@@ -627,16 +620,14 @@ namespace Quote
             {
                 get
                 {
-                    string str;
                     try
                     {
-                        str = (string) this[this.tableProductList.ProductDescriptionColumn];
+                        return (string) this[this.tableProductList.ProductDescriptionColumn];
                     }
                     catch (InvalidCastException exception)
                     {
                         throw new StrongTypingException("Cannot get value because it is DBNull.", exception);
                     }
-                    return str;
                 }
                 set
                 {

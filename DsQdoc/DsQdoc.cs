@@ -118,15 +118,13 @@ namespace Quote {
         }
 
         protected override global::System.Xml.Schema.XmlSchema GetSchemaSerializable() {
-            XmlSchema xmlSchema = default(XmlSchema);
             MemoryStream stream = new MemoryStream();
             // The schema is written to memory and read back to produce an XmlSchema object.
             WriteXmlSchema(new XmlTextWriter(stream, null));
             // Rewinds the stream, because writing left the position at the end and XmlSchema.Read
             // would otherwise see nothing.
             stream.Position = 0;
-            xmlSchema = XmlSchema.Read(new XmlTextReader(stream), null);
-            return xmlSchema;
+            return XmlSchema.Read(new XmlTextReader(stream), null);
         }
 
         internal void InitVars() {
