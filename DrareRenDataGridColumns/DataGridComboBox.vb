@@ -150,15 +150,15 @@ Public Class DataGridComboBox : Inherits ComboBox
                 Found = False
                 ' Rows are scanned in table order, and the first row whose first int1
                 ' characters match wins.
-                For indexDB.Text = 0 To tblOriginal.Rows.Count - 1
+                For indexDB.Value = 0 To tblOriginal.Rows.Count - 1
                     If CBool(IIf(CaseSensitiveSearch,
-                              Mid(tblOriginal.Rows(indexDB.Text)(.DisplayMember).ToString, 1, int1) = Mid(dbText.Text, 1, int1),
-                              UCase(Mid(tblOriginal.Rows(indexDB.Text)(.DisplayMember).ToString, 1, int1)) = UCase(Mid(dbText.Text, 1, int1)))) Then
+                              Mid(tblOriginal.Rows(indexDB.Value)(.DisplayMember).ToString, 1, int1) = Mid(dbText.Text, 1, int1),
+                              UCase(Mid(tblOriginal.Rows(indexDB.Value)(.DisplayMember).ToString, 1, int1)) = UCase(Mid(dbText.Text, 1, int1)))) Then
 
                         ' Assigning Text raises TextChanged again from inside this handler.
                         ' The caret is put back at int1 so the rest of the entry stays after
                         ' it.
-                        .Text = (tblOriginal.Rows(indexDB.Text)(.DisplayMember).ToString)
+                        .Text = (tblOriginal.Rows(indexDB.Value)(.DisplayMember).ToString)
                         .SelectionStart = int1
                         Found = True
                         Exit For
@@ -184,8 +184,8 @@ Public Class DataGridComboBox : Inherits ComboBox
             Dim currentIndex As IndexItem = New IndexItem(0)
             ' If no row matches exactly, the counter ends at Rows.Count, one past the last
             ' row, and that value is passed on as StartRow.
-            For currentIndex.Text = 0 To tblOriginal.Rows.Count - 1
-                If (tblOriginal.Rows(currentIndex.Text)(box.DisplayMember).ToString = box.Text) Then
+            For currentIndex.Value = 0 To tblOriginal.Rows.Count - 1
+                If (tblOriginal.Rows(currentIndex.Value)(box.DisplayMember).ToString = box.Text) Then
                     'current index position in listservice
                     Exit For
                 End If
@@ -259,7 +259,7 @@ Public Class DataGridComboBox : Inherits ComboBox
 
                 .Tbl = tblOriginal
 
-                .StartRow = currentIndex.Text
+                .StartRow = currentIndex.Value
                 .ShowDialog()
 
                 If ChildFields(0) <> "" Then
@@ -382,7 +382,7 @@ Public Class DataGridComboBox : Inherits ComboBox
     End Sub
 
     Private Structure IndexItem
-        Public Text As Integer
+        Public Value As Integer
         Public BackColor As Color
         Public ForeColor As Color
         Public Enabled As Boolean
@@ -391,7 +391,7 @@ Public Class DataGridComboBox : Inherits ComboBox
         Public Visible As Boolean
 
         Public Sub New(ByVal String1 As Integer)
-            Text = String1
+            Value = String1
         End Sub
     End Structure
 

@@ -84,10 +84,10 @@ Public Class DateTimeTextBox
     End Property
 #End Region
     ''' <summary>
-    ''' Text is an Integer here; it holds the group counters.
+    ''' Value holds the group counters.
     ''' </summary>
     Private Structure CheckDateStructure
-        Public Text As Integer
+        Public Value As Integer
         Public BackColor As System.Drawing.Color
         Public ForeColor As System.Drawing.Color
         Public Enabled As Boolean
@@ -95,7 +95,7 @@ Public Class DateTimeTextBox
         Public Height As Integer
         Public Visible As Boolean
         Public Sub New(ByVal String1 As Integer)
-            Text = String1
+            Value = String1
         End Sub
     End Structure
     Private Structure validateDateStructure
@@ -112,16 +112,16 @@ Public Class DateTimeTextBox
     End Structure
 
     ''' <summary>
-    ''' lblMonthCount.Text holds the number of digits already typed in the group under the caret,
+    ''' PositionInGroup.Value holds the number of digits already typed in the group under the caret,
     ''' plus one. A value of 1 means the group is empty, and 3 means it holds two digits. For
     ''' example, "12/3" with the caret at the end gives 4 - 2 = 2.
     ''' </summary>
-    Private lblMonthCount As New DateTimeTextBox.CheckDateStructure(0)
+    Private PositionInGroup As New DateTimeTextBox.CheckDateStructure(0)
     ''' <summary>
-    ''' lblDaysCount.Text holds how many delimiters come before the caret. That is the zero-based
+    ''' GroupIndex.Value holds how many delimiters come before the caret. That is the zero-based
     ''' index of the group being typed: 0 for the first group, 1 for the second, 2 for the third.
     ''' </summary>
-    Private lblDaysCount As New DateTimeTextBox.CheckDateStructure(0)
+    Private GroupIndex As New DateTimeTextBox.CheckDateStructure(0)
     Private MaxLen As Integer = 0
     Private NavigationChar As String = ""
     Private OldValue As String = ""
@@ -161,16 +161,16 @@ Public Class DateTimeTextBox
         ' With no delimiter before the caret, LastIndexOf gives -1. So an empty box yields 0 -
         ' (-1) = 1, and "1" with the caret after it yields 2. These are the same values as right
         ' after a delimiter.
-        lblMonthCount.Text = SelectionStart - Text.Substring(0, SelectionStart).LastIndexOf(mvarDelimiterChar)
+        PositionInGroup.Value = SelectionStart - Text.Substring(0, SelectionStart).LastIndexOf(mvarDelimiterChar)
 
-        lblDaysCount.Text = 0
+        GroupIndex.Value = 0
 
-        lblDaysCount.BackColor = MyBase.BackColor
-        lblDaysCount.ForeColor = MyBase.ForeColor
-        lblDaysCount.Enabled = True
-        lblDaysCount.Width = lenTextBox
-        lblDaysCount.Height = lenTextBoeForLastDelim
-        lblDaysCount.Visible = True
+        GroupIndex.BackColor = MyBase.BackColor
+        GroupIndex.ForeColor = MyBase.ForeColor
+        GroupIndex.Enabled = True
+        GroupIndex.Width = lenTextBox
+        GroupIndex.Height = lenTextBoeForLastDelim
+        GroupIndex.Visible = True
 
         Dim TextBoxLen As String = Mid(Text, 1, SelectionStart)
 
@@ -182,7 +182,7 @@ Public Class DateTimeTextBox
         Do
             NextNextString = InStr(Mid(TextBoxLen, i), mvarDelimiterChar)
             If NextNextString > 0 Then
-                lblDaysCount.Text = lblDaysCount.Text + 1
+                GroupIndex.Value = GroupIndex.Value + 1
                 i += NextNextString
 
             Else
@@ -195,8 +195,8 @@ Public Class DateTimeTextBox
         ' 12-hour stencils, they toggle AM/PM without erasing the time.
         If MyBase.SelectedText = Text And Not Char.IsLetter(e.KeyChar) Then
             lenTextBoeForLastDelim = -1
-            lblMonthCount.Text = 0
-            lblDaysCount.Text = 0
+            PositionInGroup.Value = 0
+            GroupIndex.Value = 0
             Text = ""
             lenTextBox = 0
         End If
@@ -207,7 +207,7 @@ Public Class DateTimeTextBox
                     If lenTextBox >= MaxLen And Not MyBase.SelectedText = Text Then 'textbox is full
                         ' In a full 12-hour box, a digit typed one position past a delimiter
                         ' beyond index 1 flips AM/PM instead of being typed.
-                        If lenTextBoeForLastDelim > 1 And lblMonthCount.Text = 2 And (mvarStencil = Stencils.HHMM12 Or mvarStencil = Stencils.HHMMSS12) Then
+                        If lenTextBoeForLastDelim > 1 And PositionInGroup.Value = 2 And (mvarStencil = Stencils.HHMM12 Or mvarStencil = Stencils.HHMMSS12) Then
                             'the following  changes the AM to PM or to another AM
                             DirectCast(Parent, DateTimeBox).AMPM.Text = IIf(DirectCast(Parent, DateTimeBox).AMPM.Text = "AM", "PM", "AM")
                         End If
@@ -216,20 +216,20 @@ Public Class DateTimeTextBox
                     End If
                     'If last character, append the delimiter
                     If SelectionStart = lenTextBox Then 'last character
-                        If lblMonthCount.Text = 3 And lblDaysCount.Text < 2 AndAlso e.KeyChar <> mvarDelimiterChar Then
-                            lblDaysCount.Text += 1
+                        If PositionInGroup.Value = 3 And GroupIndex.Value < 2 AndAlso e.KeyChar <> mvarDelimiterChar Then
+                            GroupIndex.Value += 1
                             MyBase.AppendText(mvarDelimiterChar)
                         End If
 
                         oToolTip.SetToolTip(Me, "")
                         ' And binds tighter than Or, so this reads: the second digit of any group,
                         ' or a first hour digit above 2 while in the first group.
-                        If lblMonthCount.Text = 2 Or CInt(e.KeyChar.ToString) > 2 And lblDaysCount.Text = 0 Then
+                        If PositionInGroup.Value = 2 Or CInt(e.KeyChar.ToString) > 2 And GroupIndex.Value = 0 Then
                             Dim NewTextInEditedMonth As String = IIf(lenTextBoeForLastDelim = -1, e.KeyChar.ToString, Text.Substring(lenTextBoeForLastDelim + 1) & e.KeyChar.ToString)
                             '-- Insert the 0
-                            If lblDaysCount.Text < 2 Then
+                            If GroupIndex.Value < 2 Then
                                 If SelectionStart = lenTextBox Then
-                                    If lblMonthCount.Text = 1 Then MyBase.AppendText("0")
+                                    If PositionInGroup.Value = 1 Then MyBase.AppendText("0")
                                     MyBase.AppendText(e.KeyChar.ToString)
                                 End If
 
@@ -256,7 +256,7 @@ Public Class DateTimeTextBox
                                             ' hour turns the second digit into a zero-padded
                                             ' minute: "027" becomes "02:07".
                                             Text = lblPontsCout.Text.Insert(2, mvarDelimiterChar & "0")
-                                            lblDaysCount.Text += 1
+                                            GroupIndex.Value += 1
                                             If mvarStencil = Stencils.HHMMSS24 Or mvarStencil = Stencils.HHMMSS12 Then MyBase.AppendText(mvarDelimiterChar)
                                         Else
                                             ' Here the second digit stays as the first minute
@@ -265,15 +265,15 @@ Public Class DateTimeTextBox
                                             MyBase.AppendText("")
                                         End If
 
-                                        lblDaysCount.Text += 1
+                                        GroupIndex.Value += 1
                                     Else
                                         MyBase.AppendText(mvarDelimiterChar)
-                                        lblDaysCount.Text += 1
+                                        GroupIndex.Value += 1
                                     End If
                                     ' The key was already appended, so it is marked handled to
                                     ' keep the TextBox from inserting it a second time.
                                     e.Handled = True
-                                ElseIf lblDaysCount.Text = 1 Then
+                                ElseIf GroupIndex.Value = 1 Then
                                     ' NewTextInEditedMonth holds the minute digits typed so far,
                                     ' including this key, which was appended above. A value above
                                     ' 59 is split. For example, "10:78" gets a "0" at index 3 and,
@@ -291,7 +291,7 @@ Public Class DateTimeTextBox
                                         MyBase.AppendText(mvarDelimiterChar)
                                     End If
 
-                                    lblDaysCount.Text += 1
+                                    GroupIndex.Value += 1
                                     e.Handled = True
                                 End If
                             End If
@@ -299,23 +299,23 @@ Public Class DateTimeTextBox
                             ' A first minute or second digit above 5 cannot start a value up to
                             ' 59, so it is padded. For example, "10:" plus "7" gives "10:07",
                             ' followed by a delimiter when another group follows.
-                            If lblMonthCount.Text = 1 And CInt(e.KeyChar.ToString) > 5 And lblDaysCount.Text < 3 Then
-                                If lblMonthCount.Text = 1 Then MyBase.AppendText("0")
+                            If PositionInGroup.Value = 1 And CInt(e.KeyChar.ToString) > 5 And GroupIndex.Value < 3 Then
+                                If PositionInGroup.Value = 1 Then MyBase.AppendText("0")
                                 MyBase.AppendText(e.KeyChar.ToString)
 
                                 ' Seconds stencils have three groups, so a delimiter follows
                                 ' groups 0 and 1. Minute stencils have two groups, so only group 0
                                 ' gets one.
-                                If (lblDaysCount.Text < 2 And (mvarStencil = Stencils.HHMMSS24 Or mvarStencil = Stencils.HHMMSS12)) Or _
-                                    (lblDaysCount.Text < 1 And (mvarStencil = Stencils.HHMM24 Or mvarStencil = Stencils.HHMM12)) Then
+                                If (GroupIndex.Value < 2 And (mvarStencil = Stencils.HHMMSS24 Or mvarStencil = Stencils.HHMMSS12)) Or _
+                                    (GroupIndex.Value < 1 And (mvarStencil = Stencils.HHMM24 Or mvarStencil = Stencils.HHMM12)) Then
                                     MyBase.AppendText(mvarDelimiterChar)
                                 End If
 
-                                lblDaysCount.Text += 1
+                                GroupIndex.Value += 1
                                 e.Handled = True
-                            ElseIf lblDaysCount.Text = 2 And (mvarStencil = Stencils.HHMM24 Or mvarStencil = Stencils.HHMM12) Then
+                            ElseIf GroupIndex.Value = 2 And (mvarStencil = Stencils.HHMM24 Or mvarStencil = Stencils.HHMM12) Then
                                 e.Handled = True
-                            ElseIf lblMonthCount.Text > 2 Then
+                            ElseIf PositionInGroup.Value > 2 Then
                                 e.Handled = True
 
                             End If
@@ -326,10 +326,10 @@ Public Class DateTimeTextBox
                     ' string. A delimiter typed into an empty group becomes "0" plus the delimiter
                     ' at that spot: "12:" becomes "12:0:".
                     Dim lblPontsCout As DateTimeTextBox.validateDateStructure = CreateDateStructure(IIf(lenTextBoeForLastDelim = -1, Text.Substring(lenTextBoeForLastDelim + 1), Text))
-                    If lblMonthCount.Text = 1 Then
+                    If PositionInGroup.Value = 1 Then
                         Text = lblPontsCout.Text.Insert(lenTextBoeForLastDelim + 1, "0")
                         MyBase.AppendText(mvarDelimiterChar)
-                        lblDaysCount.Text += 1
+                        GroupIndex.Value += 1
                         e.Handled = True
                     End If
 
@@ -345,14 +345,14 @@ Public Class DateTimeTextBox
                 ' counters are rebuilt from Text and SelectionStart at the start of the next key
                 ' press.
                 If lenTextBox - lenTextBoeForLastDelim = 1 Then
-                    lblDaysCount.Text = lblDaysCount.Text - 1
-                    If lenTextBoeForLastDelim > -1 Then lblMonthCount.Text = 2
-                    If lenTextBoeForLastDelim <= -1 Then lblMonthCount.Text = lblMonthCount.Text - 1
+                    GroupIndex.Value = GroupIndex.Value - 1
+                    If lenTextBoeForLastDelim > -1 Then PositionInGroup.Value = 2
+                    If lenTextBoeForLastDelim <= -1 Then PositionInGroup.Value = PositionInGroup.Value - 1
                 Else
                     If lenTextBoeForLastDelim > -1 Then
-                        lblMonthCount.Text = lenTextBox - lenTextBoeForLastDelim - 1
+                        PositionInGroup.Value = lenTextBox - lenTextBoeForLastDelim - 1
                     Else
-                        lblMonthCount.Text = lenTextBox - 1
+                        PositionInGroup.Value = lenTextBox - 1
                     End If
                 End If
             End If
@@ -379,16 +379,16 @@ Public Class DateTimeTextBox
         Dim lenTextBoeForLastDelim As Integer = Text.LastIndexOf(mvarDelimiterChar)
 
         ' This is the same group counter as in CheckDate, so a full four-digit year reads 5.
-        lblMonthCount.Text = SelectionStart - Mid(Text, 1, SelectionStart).LastIndexOf(mvarDelimiterChar)
+        PositionInGroup.Value = SelectionStart - Mid(Text, 1, SelectionStart).LastIndexOf(mvarDelimiterChar)
 
-        lblDaysCount.Text = 0
+        GroupIndex.Value = 0
 
-        lblDaysCount.BackColor = MyBase.BackColor
-        lblDaysCount.ForeColor = MyBase.ForeColor
-        lblDaysCount.Enabled = True
-        lblDaysCount.Width = lenTextBox
-        lblDaysCount.Height = lenTextBoeForLastDelim
-        lblDaysCount.Visible = True
+        GroupIndex.BackColor = MyBase.BackColor
+        GroupIndex.ForeColor = MyBase.ForeColor
+        GroupIndex.Enabled = True
+        GroupIndex.Width = lenTextBox
+        GroupIndex.Height = lenTextBoeForLastDelim
+        GroupIndex.Visible = True
 
         Dim TextBoxLen As String = Mid(Text, 1, SelectionStart)
 
@@ -398,7 +398,7 @@ Public Class DateTimeTextBox
         Do
             NextNextString = InStr(Mid(TextBoxLen, i), mvarDelimiterChar)
             If NextNextString > 0 Then
-                lblDaysCount.Text += 1
+                GroupIndex.Value += 1
                 i += NextNextString
 
             Else
@@ -409,8 +409,8 @@ Public Class DateTimeTextBox
 
         If MyBase.SelectedText = Text Then
             lenTextBoeForLastDelim = -1
-            lblMonthCount.Text = 0
-            lblDaysCount.Text = 0
+            PositionInGroup.Value = 0
+            GroupIndex.Value = 0
             Text = ""
             lenTextBox = 0
         End If
@@ -424,22 +424,22 @@ Public Class DateTimeTextBox
                         If e.KeyChar <> mvarDelimiterChar Then
                             ' After a full year (5 in group 0) or a full two-digit month (3 in
                             ' group 1), the delimiter is appended before the new digit.
-                            If ((lblMonthCount.Text = 5 And lblDaysCount.Text < 1) Or (lblMonthCount.Text = 3 And lblDaysCount.Text = 1)) AndAlso e.KeyChar <> mvarDelimiterChar Then
-                                lblDaysCount.Text += 1
+                            If ((PositionInGroup.Value = 5 And GroupIndex.Value < 1) Or (PositionInGroup.Value = 3 And GroupIndex.Value = 1)) AndAlso e.KeyChar <> mvarDelimiterChar Then
+                                GroupIndex.Value += 1
                                 MyBase.AppendText(mvarDelimiterChar)
                             End If
                             oToolTip.SetToolTip(Me, "")
 
                             ' Only the month and day groups are padded or checked here. Year
                             ' digits are typed as they come.
-                            If (lblMonthCount.Text = 2 Or CInt(e.KeyChar.ToString) > 1) And (lblDaysCount.Text = 1 Or lblDaysCount.Text = 2) Then
+                            If (PositionInGroup.Value = 2 Or CInt(e.KeyChar.ToString) > 1) And (GroupIndex.Value = 1 Or GroupIndex.Value = 2) Then
                                 Dim NewTextInEditedMonth As String = IIf(lenTextBoeForLastDelim = -1, e.KeyChar.ToString, Text.Substring(lenTextBoeForLastDelim + 1) & e.KeyChar.ToString)
                                 '-- Insert the 0 If
 
-                                If (lblMonthCount.Text = 1 Or lblMonthCount.Text = 5) And lblDaysCount.Text < 2 Then
+                                If (PositionInGroup.Value = 1 Or PositionInGroup.Value = 5) And GroupIndex.Value < 2 Then
                                     MyBase.AppendText("0")
                                     MyBase.AppendText(e.KeyChar.ToString)
-                                ElseIf lblMonthCount.Text < 3 Then
+                                ElseIf PositionInGroup.Value < 3 Then
                                     MyBase.AppendText(e.KeyChar.ToString)
                                 End If
 
@@ -451,54 +451,54 @@ Public Class DateTimeTextBox
                                         Dim strtext As DateTimeTextBox.validateDateStructure = CreateDateStructure(Text.Insert(5, "0"))
                                         If CInt(NewTextInEditedMonth.Substring(1, 1)) > 3 Then
                                             Text = strtext.Text.Insert(7, mvarDelimiterChar & "0")
-                                            lblDaysCount.Text += 1
+                                            GroupIndex.Value += 1
                                             MyBase.AppendText("")
                                         Else
                                             Text = strtext.Text.Insert(7, mvarDelimiterChar)
-                                            lblDaysCount.Text += 1
+                                            GroupIndex.Value += 1
                                             MyBase.AppendText("")
                                         End If
                                     Else
                                         MyBase.AppendText(mvarDelimiterChar)
-                                        lblDaysCount.Text += 1
+                                        GroupIndex.Value += 1
                                     End If
                                     e.Handled = True
                                 Else
-                                    If lblDaysCount.Text = 2 Then
+                                    If GroupIndex.Value = 2 Then
                                         ' A first day digit above 3 is zero-padded at index 8:
                                         ' "2024/03/5" becomes "2024/03/05".
                                         If CInt(Mid(NewTextInEditedMonth, 1, 1)) > 3 Then
                                             Dim strtext As DateTimeTextBox.validateDateStructure = CreateDateStructure(Text.Insert(8, "0"))
                                             Text = strtext.Text.Insert(8, "")
-                                            lblDaysCount.Text += 1
+                                            GroupIndex.Value += 1
                                         End If
                                         ' No year is passed, so February is checked against the
                                         ' current year's length, not the typed year. The key stays
                                         ' in the box even when the message is shown.
                                         If Not ValidMonthDay(CInt(Replace(Text.Substring(5, 2), mvarDelimiterChar, "")), CInt(NewTextInEditedMonth)) Then
                                             ShowErrMessage(IIf(ErrMessageRightDay = "", "Make sure this month has that day", ErrMessageRightDay))
-                                        ElseIf lblMonthCount.Text = 2 Then
-                                            lblDaysCount.Text += 1
+                                        ElseIf PositionInGroup.Value = 2 Then
+                                            GroupIndex.Value += 1
                                         End If
                                         e.Handled = True
                                     Else
                                         MyBase.AppendText(mvarDelimiterChar)
-                                        lblDaysCount.Text += 1
+                                        GroupIndex.Value += 1
                                         e.Handled = True
                                     End If
                                 End If
                             Else
-                                If lblMonthCount.Text = 1 And CInt(e.KeyChar.ToString) > 1 And (lblDaysCount.Text = 1 Or lblDaysCount.Text = 2) Then
-                                    If lblMonthCount.Text = 1 Then MyBase.AppendText("0")
+                                If PositionInGroup.Value = 1 And CInt(e.KeyChar.ToString) > 1 And (GroupIndex.Value = 1 Or GroupIndex.Value = 2) Then
+                                    If PositionInGroup.Value = 1 Then MyBase.AppendText("0")
                                     MyBase.AppendText(e.KeyChar.ToString)
-                                    If lblDaysCount.Text < 2 Then
+                                    If GroupIndex.Value < 2 Then
                                         MyBase.AppendText(mvarDelimiterChar)
-                                        lblDaysCount.Text += 1
+                                        GroupIndex.Value += 1
                                     End If
                                     e.Handled = True
-                                ElseIf lblMonthCount.Text > 2 And lblDaysCount.Text = 3 Then
+                                ElseIf PositionInGroup.Value > 2 And GroupIndex.Value = 3 Then
                                     e.Handled = True
-                                ElseIf lblMonthCount.Text = 1 And lblDaysCount.Text = 3 Then
+                                ElseIf PositionInGroup.Value = 1 And GroupIndex.Value = 3 Then
                                     If CInt(e.KeyChar.ToString) > 3 Then
                                         MyBase.AppendText("0")
                                         MyBase.AppendText(e.KeyChar.ToString)
@@ -512,18 +512,18 @@ Public Class DateTimeTextBox
                             ' to four digits. Examples: "5" becomes "2005", "87" becomes "1987",
                             ' "24" becomes "2024", "987" becomes "1987", and "024" becomes "2024".
                             ' The typed delimiter is handled and replaced by the appended one.
-                            If lblDaysCount.Text = 0 And (lblMonthCount.Text > 1) And (lblMonthCount.Text < 5) Then
+                            If GroupIndex.Value = 0 And (PositionInGroup.Value > 1) And (PositionInGroup.Value < 5) Then
                                 'Code for when days count = 0 and month count > 1 and < 5
                                 Dim strtext As DateTimeTextBox.validateDateStructure = CreateDateStructure(IIf(lenTextBoeForLastDelim = -1, Text.Substring(lenTextBoeForLastDelim + 1), Text))
-                                If lblMonthCount.Text = 2 Then
+                                If PositionInGroup.Value = 2 Then
                                     Text = strtext.Text.Insert(lenTextBoeForLastDelim + 1, "200")
-                                ElseIf lblMonthCount.Text = 3 Then
+                                ElseIf PositionInGroup.Value = 3 Then
                                     Text = strtext.Text.Insert(lenTextBoeForLastDelim + 1, IIf(CInt(strtext.Text) > 29, "19", "20"))
-                                ElseIf lblMonthCount.Text = 4 Then
+                                ElseIf PositionInGroup.Value = 4 Then
                                     Text = strtext.Text.Insert(lenTextBoeForLastDelim + 1, IIf(CInt(strtext.Text) > 300, "1", "2"))
                                 End If
                                 MyBase.AppendText(mvarDelimiterChar)
-                                lblDaysCount.Text += 1
+                                GroupIndex.Value += 1
                                 e.Handled = True
                             End If
                         End If
@@ -549,16 +549,16 @@ Public Class DateTimeTextBox
 
         Dim lenTextBoeForLastDelim As Integer = Text.LastIndexOf(mvarDelimiterChar)
 
-        lblMonthCount.Text = SelectionStart - Mid(Text, 1, SelectionStart).LastIndexOf(mvarDelimiterChar)
+        PositionInGroup.Value = SelectionStart - Mid(Text, 1, SelectionStart).LastIndexOf(mvarDelimiterChar)
 
-        lblDaysCount.Text = 0
+        GroupIndex.Value = 0
 
-        lblDaysCount.BackColor = MyBase.BackColor
-        lblDaysCount.ForeColor = MyBase.ForeColor
-        lblDaysCount.Enabled = True
-        lblDaysCount.Width = lenTextBox
-        lblDaysCount.Height = lenTextBoeForLastDelim
-        lblDaysCount.Visible = True
+        GroupIndex.BackColor = MyBase.BackColor
+        GroupIndex.ForeColor = MyBase.ForeColor
+        GroupIndex.Enabled = True
+        GroupIndex.Width = lenTextBox
+        GroupIndex.Height = lenTextBoeForLastDelim
+        GroupIndex.Visible = True
 
         Dim TextBoxLen As String = Mid(Text, 1, SelectionStart)
 
@@ -568,7 +568,7 @@ Public Class DateTimeTextBox
         Do
             NextNextString = InStr(Mid(TextBoxLen, i), mvarDelimiterChar)
             If NextNextString > 0 Then
-                lblDaysCount.Text += 1
+                GroupIndex.Value += 1
                 i += NextNextString
 
             Else
@@ -579,8 +579,8 @@ Public Class DateTimeTextBox
 
         If MyBase.SelectedText = Text Then
             lenTextBoeForLastDelim = -1
-            lblMonthCount.Text = 0
-            lblDaysCount.Text = 0
+            PositionInGroup.Value = 0
+            GroupIndex.Value = 0
             Text = ""
             lenTextBox = 0
         End If
@@ -594,19 +594,19 @@ Public Class DateTimeTextBox
                         If e.KeyChar <> mvarDelimiterChar Then
                             ' When the first or second group already holds two digits at the end,
                             ' the delimiter is appended before the new digit.
-                            If lblMonthCount.Text = 3 And lblDaysCount.Text < 2 AndAlso e.KeyChar <> mvarDelimiterChar Then
-                                lblDaysCount.Text += 1
+                            If PositionInGroup.Value = 3 And GroupIndex.Value < 2 AndAlso e.KeyChar <> mvarDelimiterChar Then
+                                GroupIndex.Value += 1
                                 MyBase.AppendText(mvarDelimiterChar)
                             End If
                             oToolTip.SetToolTip(Me, "")
 
                             ' And binds tighter than Or: the second digit of a group, or, in
                             ' month-first stencils only, a first month digit above 1.
-                            If lblMonthCount.Text = 2 Or CInt(e.KeyChar.ToString) > 1 And lblDaysCount.Text = 0 And (mvarStencil = Stencils.MMDDYY Or mvarStencil = Stencils.MMDDYYYY) Then
+                            If PositionInGroup.Value = 2 Or CInt(e.KeyChar.ToString) > 1 And GroupIndex.Value = 0 And (mvarStencil = Stencils.MMDDYY Or mvarStencil = Stencils.MMDDYYYY) Then
                                 Dim NewTextInEditedMonth As String = IIf(lenTextBoeForLastDelim = -1, e.KeyChar.ToString, Text.Substring(lenTextBoeForLastDelim + 1) & e.KeyChar.ToString)
                                 'Insert a zero and append the delimiter
-                                If lblDaysCount.Text < 2 Then
-                                    If lblMonthCount.Text = 1 Then MyBase.AppendText("0")
+                                If GroupIndex.Value < 2 Then
+                                    If PositionInGroup.Value = 1 Then MyBase.AppendText("0")
                                     MyBase.AppendText(e.KeyChar.ToString)
 
                                     If lenTextBoeForLastDelim < 0 And Text.Length < 3 Then
@@ -625,17 +625,17 @@ Public Class DateTimeTextBox
 
                                                 If CInt(Text) > 13 And dd Then
                                                     Text = lblPontsCout.Text.Insert(2, mvarDelimiterChar & "0")
-                                                    lblDaysCount.Text += 1
+                                                    GroupIndex.Value += 1
                                                     MyBase.AppendText(mvarDelimiterChar)
                                                 Else
                                                     Text = lblPontsCout.Text.Insert(2, mvarDelimiterChar)
                                                     MyBase.AppendText("")
                                                 End If
 
-                                                lblDaysCount.Text += 1
+                                                GroupIndex.Value += 1
                                             Else
                                                 MyBase.AppendText(mvarDelimiterChar)
-                                                lblDaysCount.Text += 1
+                                                GroupIndex.Value += 1
                                             End If
                                         ElseIf mvarStencil = Stencils.DDMMYY Or mvarStencil = Stencils.DDMMYYYY Then
                                             ' Day-first: a pair above 31 is split after a padded
@@ -645,14 +645,14 @@ Public Class DateTimeTextBox
                                                 Dim lblPontsCout As DateTimeTextBox.validateDateStructure = CreateDateStructure(Text.Insert(0, "0"))
                                                 Text = lblPontsCout.Text.Insert(2, mvarDelimiterChar)
                                                 MyBase.AppendText("")
-                                                lblDaysCount.Text += 1
+                                                GroupIndex.Value += 1
                                             Else
                                                 MyBase.AppendText(mvarDelimiterChar)
-                                                lblDaysCount.Text += 1
+                                                GroupIndex.Value += 1
                                             End If
                                         End If
                                         e.Handled = True
-                                    ElseIf lblDaysCount.Text = 1 Then
+                                    ElseIf GroupIndex.Value = 1 Then
                                         If mvarStencil = Stencils.MMDDYY Or mvarStencil = Stencils.MMDDYYYY Then
                                             ' The month is the text before the last delimiter and
                                             ' the day is the typed pair. No year is passed, so
@@ -662,7 +662,7 @@ Public Class DateTimeTextBox
                                                 ShowErrMessage(IIf(ErrMessageRightDay = "", "Make sure this month has that day", ErrMessageRightDay))
                                             Else
                                                 MyBase.AppendText(mvarDelimiterChar)
-                                                lblDaysCount.Text += 1
+                                                GroupIndex.Value += 1
                                             End If
                                         ElseIf mvarStencil = Stencils.DDMMYY Or mvarStencil = Stencils.DDMMYYYY Then
                                             ' Day-first: a month pair above 12 is split, so
@@ -671,12 +671,12 @@ Public Class DateTimeTextBox
                                                 Dim lblPontsCout As DateTimeTextBox.validateDateStructure = CreateDateStructure(Text.Insert(3, "0"))
                                                 Text = lblPontsCout.Text.Insert(5, mvarDelimiterChar)
                                                 MyBase.AppendText("")
-                                                lblDaysCount.Text += 1
+                                                GroupIndex.Value += 1
                                             ElseIf Not ValidMonthDay(CInt(NewTextInEditedMonth), CInt(Text.Substring(0, lenTextBoeForLastDelim))) Then
                                                 ShowErrMessage(IIf(ErrMessageRightDay = "", "Make sure this month has that day", ErrMessageRightDay))
                                             Else
                                                 MyBase.AppendText(mvarDelimiterChar)
-                                                lblDaysCount.Text += 1
+                                                GroupIndex.Value += 1
                                             End If
                                         End If
                                         e.Handled = True
@@ -685,36 +685,36 @@ Public Class DateTimeTextBox
                             Else
                                 ' Month-first: a first day digit above 3 cannot start a day up to
                                 ' 31, so it is padded. "12/" plus "5" gives "12/05/".
-                                If lblMonthCount.Text = 1 And CInt(e.KeyChar.ToString) > 3 And lblDaysCount.Text < 2 And (mvarStencil = Stencils.MMDDYY Or mvarStencil = Stencils.MMDDYYYY) Then
-                                    If lblMonthCount.Text = 1 Then MyBase.AppendText("0")
+                                If PositionInGroup.Value = 1 And CInt(e.KeyChar.ToString) > 3 And GroupIndex.Value < 2 And (mvarStencil = Stencils.MMDDYY Or mvarStencil = Stencils.MMDDYYYY) Then
+                                    If PositionInGroup.Value = 1 Then MyBase.AppendText("0")
                                     MyBase.AppendText(e.KeyChar.ToString)
                                     MyBase.AppendText(mvarDelimiterChar)
-                                    lblDaysCount.Text += 1
+                                    GroupIndex.Value += 1
                                     e.Handled = True
-                                ElseIf lblMonthCount.Text = 1 And CInt(e.KeyChar.ToString) > 3 And lblDaysCount.Text < 1 And (mvarStencil = Stencils.DDMMYY Or mvarStencil = Stencils.DDMMYYYY) Then
-                                    If lblMonthCount.Text = 1 Then MyBase.AppendText("0")
+                                ElseIf PositionInGroup.Value = 1 And CInt(e.KeyChar.ToString) > 3 And GroupIndex.Value < 1 And (mvarStencil = Stencils.DDMMYY Or mvarStencil = Stencils.DDMMYYYY) Then
+                                    If PositionInGroup.Value = 1 Then MyBase.AppendText("0")
                                     MyBase.AppendText(e.KeyChar.ToString)
                                     MyBase.AppendText(mvarDelimiterChar)
-                                    lblDaysCount.Text += 1
+                                    GroupIndex.Value += 1
                                     e.Handled = True
-                                ElseIf lblMonthCount.Text = 1 And CInt(e.KeyChar.ToString) > 1 And lblDaysCount.Text = 1 And (mvarStencil = Stencils.DDMMYY Or mvarStencil = Stencils.DDMMYYYY) Then
-                                    If lblMonthCount.Text = 1 Then MyBase.AppendText("0")
+                                ElseIf PositionInGroup.Value = 1 And CInt(e.KeyChar.ToString) > 1 And GroupIndex.Value = 1 And (mvarStencil = Stencils.DDMMYY Or mvarStencil = Stencils.DDMMYYYY) Then
+                                    If PositionInGroup.Value = 1 Then MyBase.AppendText("0")
                                     MyBase.AppendText(e.KeyChar.ToString)
                                     MyBase.AppendText(mvarDelimiterChar)
-                                    lblDaysCount.Text += 1
+                                    GroupIndex.Value += 1
                                     e.Handled = True
                                 ElseIf mvarStencil = Stencils.DDMMYYYY Or mvarStencil = Stencils.MMDDYYYY Then
 
                                     ' This only warns; the digit is still typed.
-                                    If lblMonthCount.Text = 1 And lblDaysCount.Text = 2 And CInt(e.KeyChar.ToString) > 2 Then
+                                    If PositionInGroup.Value = 1 And GroupIndex.Value = 2 And CInt(e.KeyChar.ToString) > 2 Then
                                         ShowErrMessage(IIf(ErrMessageYearsStart = "", "Years start with 1 or 2", ErrMessageYearsStart))
                                     End If
 
                                     ' Four year digits are already typed, so a fifth is dropped.
-                                    If lblMonthCount.Text > 4 Then
+                                    If PositionInGroup.Value > 4 Then
                                         e.Handled = True
                                     End If
-                                ElseIf (mvarStencil = Stencils.DDMMYY Or mvarStencil = Stencils.MMDDYY) AndAlso lblMonthCount.Text > 2 Then
+                                ElseIf (mvarStencil = Stencils.DDMMYY Or mvarStencil = Stencils.MMDDYY) AndAlso PositionInGroup.Value > 2 Then
                                     e.Handled = True
                                 End If
                             End If
@@ -723,10 +723,10 @@ Public Class DateTimeTextBox
                             ' plus the delimiter.
                             Dim lblPontsCout As DateTimeTextBox.validateDateStructure = CreateDateStructure(IIf(lenTextBoeForLastDelim = -1, Text.Substring(lenTextBoeForLastDelim + 1), Text))
 
-                            If lblMonthCount.Text = 1 Then
+                            If PositionInGroup.Value = 1 Then
                                 Text = lblPontsCout.Text.Insert(lenTextBoeForLastDelim + 1, "0")
                                 MyBase.AppendText(mvarDelimiterChar)
-                                lblDaysCount.Text += 1
+                                GroupIndex.Value += 1
                                 e.Handled = True
                             End If
                         End If
@@ -740,14 +740,14 @@ Public Class DateTimeTextBox
             Else
                 e.Handled = False
                 If lenTextBox - lenTextBoeForLastDelim = 1 Then
-                    lblDaysCount.Text -= 1
-                    If lenTextBoeForLastDelim > -1 Then lblMonthCount.Text = 2
-                    If lenTextBoeForLastDelim <= -1 Then lblMonthCount.Text -= 1
+                    GroupIndex.Value -= 1
+                    If lenTextBoeForLastDelim > -1 Then PositionInGroup.Value = 2
+                    If lenTextBoeForLastDelim <= -1 Then PositionInGroup.Value -= 1
                 Else
                     If lenTextBoeForLastDelim > -1 Then
-                        lblMonthCount.Text = lenTextBox - lenTextBoeForLastDelim - 1
+                        PositionInGroup.Value = lenTextBox - lenTextBoeForLastDelim - 1
                     Else
-                        lblMonthCount.Text = lenTextBox - 1
+                        PositionInGroup.Value = lenTextBox - 1
                     End If
                 End If
             End If

@@ -74,12 +74,11 @@ Public Class FractionTextBox
     End Property
 
     ''' <summary>
-    ''' Used only as a holder for an Integer counter in Text, so "Text += 1" is arithmetic here, not
-    ''' string concatenation.
+    ''' Used only as a holder for an Integer counter in Value.
     ''' </summary>
-    Private Structure TextBox ' Structure
+    Private Structure Counter ' Structure
 
-        Public Text As Integer
+        Public Value As Integer
 
         Public BackColor As System.Drawing.Color
         Public ForeColor As System.Drawing.Color
@@ -90,7 +89,7 @@ Public Class FractionTextBox
         Public Visible As Boolean
 
         Public Sub New(ByVal String1 As Integer)
-            Text = String1
+            Value = String1
         End Sub
     End Structure
 
@@ -104,12 +103,12 @@ Public Class FractionTextBox
     ''' Number of characters in the current part before the caret, counting the key being pressed
     ''' during OnKeyPress.
     ''' </summary>
-    Private ErrorSymbolPositionCount As New TextBox(0) ' Structure initialization
+    Private ErrorSymbolPositionCount As New Counter(0) ' Structure initialization
     ''' <summary>
     ''' Zero-based index of the current part, which is the number of delimiters before the caret.
     ''' OnKeyPress uses it as the FractionsCode row.
     ''' </summary>
-    Private DelimiterSymbolCount As New TextBox(0) ' Structure initialization
+    Private DelimiterSymbolCount As New Counter(0) ' Structure initialization
 
     Private tooltip As ToolTip 'control declaration
     Private components As System.ComponentModel.Container = Nothing ' for designer generated code
@@ -244,9 +243,9 @@ Public Class FractionTextBox
 
             ' Example: text "ab/c" with the caret at 4 gives 4 - 2 - 1 = 1. With no delimiter
             ' before the caret this is just SelectionStart.
-            ErrorSymbolPositionCount.Text = MyBase.SelectionStart - Mid(MyBase.[Text], 1, MyBase.SelectionStart).LastIndexOf(DelimiterChar) - 1
+            ErrorSymbolPositionCount.Value = MyBase.SelectionStart - Mid(MyBase.[Text], 1, MyBase.SelectionStart).LastIndexOf(DelimiterChar) - 1
 
-            DelimiterSymbolCount.Text = 0
+            DelimiterSymbolCount.Value = 0
             DelimiterSymbolCount.BackColor = MyBase.BackColor
             DelimiterSymbolCount.ForeColor = MyBase.ForeColor
             DelimiterSymbolCount.Enabled = True
@@ -263,7 +262,7 @@ Public Class FractionTextBox
                 LDeleteCount1 = InStr(Mid(TextBeforeCaret, Length1), DelimiterChar)
                 ' InStr is 1-based within the remaining text, so adding its result moves Length1
                 ' just past the delimiter found.
-                If LDeleteCount1 > 0 Then DelimiterSymbolCount.Text += 1 : Length1 += LDeleteCount1 Else Exit Do
+                If LDeleteCount1 > 0 Then DelimiterSymbolCount.Value += 1 : Length1 += LDeleteCount1 Else Exit Do
             Loop
 
         Catch ex As Exception
@@ -389,11 +388,11 @@ Public Class FractionTextBox
 
         ' When all text is selected, or the box is empty, the key replaces everything, so the
         ' counters restart at the first part.
-        If MyBase.SelectedText = MyBase.[Text] Then LengthDelimiter = -1 : ErrorSymbolPositionCount.Text = 0 : DelimiterSymbolCount.Text = 0 : Length = 0
+        If MyBase.SelectedText = MyBase.[Text] Then LengthDelimiter = -1 : ErrorSymbolPositionCount.Value = 0 : DelimiterSymbolCount.Value = 0 : Length = 0
 
         Try
 
-            Select Case UCase(Mid(CStr(FractionsCode(DelimiterSymbolCount.Text, 0)), 1, 1))
+            Select Case UCase(Mid(CStr(FractionsCode(DelimiterSymbolCount.Value, 0)), 1, 1))
                 Case "N"
                     errcode = Char.IsDigit(e.KeyChar)
                     errortext = "numbers"
@@ -430,10 +429,10 @@ Public Class FractionTextBox
                     ' selected for replacement.
                     If Length >= DeleteCount And MyBase.SelectedText <> MyBase.[Text] Then e.Handled = True : Exit Sub
                     If LengthDelimiter > 0 Then
-                        ErrorSymbolPositionCount.Text = Length - LengthDelimiter
+                        ErrorSymbolPositionCount.Value = Length - LengthDelimiter
 
                     Else
-                        ErrorSymbolPositionCount.Text += 1
+                        ErrorSymbolPositionCount.Value += 1
                     End If
 
                 End If
@@ -444,70 +443,70 @@ Public Class FractionTextBox
 
                     ' With one part only, keys beyond its length are refused.
                     If FractionsCode(1, 1) = Nothing Then
-                        If ErrorSymbolPositionCount.Text > FractionsCode(0, 1) And DelimiterSymbolCount.Text = 0 Then
+                        If ErrorSymbolPositionCount.Value > FractionsCode(0, 1) And DelimiterSymbolCount.Value = 0 Then
                             e.Handled = True
                         End If
                     Else
                         ' Example: with a first part of length 2 and "a" typed, pressing "b"
                         ' appends "b/" and swallows the key. The caret then starts part 2.
-                        If ErrorSymbolPositionCount.Text = FractionsCode(0, 1) And DelimiterSymbolCount.Text = 0 Then
+                        If ErrorSymbolPositionCount.Value = FractionsCode(0, 1) And DelimiterSymbolCount.Value = 0 Then
                             If CStr(e.KeyChar) <> DelimiterChar Then
                                 Me.AppendText(e.KeyChar.ToString)
                                 Me.AppendText(DelimiterChar)
                                 e.Handled = True
-                                DelimiterSymbolCount.Text += 1
+                                DelimiterSymbolCount.Value += 1
                             End If
                         End If
 
                         If FractionsCode(2, 1) = Nothing Then
-                            If ErrorSymbolPositionCount.Text > FractionsCode(1, 1) And DelimiterSymbolCount.Text = 1 Then
+                            If ErrorSymbolPositionCount.Value > FractionsCode(1, 1) And DelimiterSymbolCount.Value = 1 Then
                                 e.Handled = True
                             End If
                         Else
 
-                            If LengthDelimiter > -1 And ErrorSymbolPositionCount.Text = FractionsCode(1, 1) And _
-                            DelimiterSymbolCount.Text = 1 Then
+                            If LengthDelimiter > -1 And ErrorSymbolPositionCount.Value = FractionsCode(1, 1) And _
+                            DelimiterSymbolCount.Value = 1 Then
                                 If CStr(e.KeyChar) <> DelimiterChar Then
                                     Me.AppendText(e.KeyChar.ToString)
                                     Me.AppendText(DelimiterChar)
                                     e.Handled = True
-                                    DelimiterSymbolCount.Text += 1
+                                    DelimiterSymbolCount.Value += 1
                                 End If
                             End If
                             If FractionsCode(3, 1) = Nothing Then
-                                If ErrorSymbolPositionCount.Text > FractionsCode(2, 1) And DelimiterSymbolCount.Text = 2 Then
+                                If ErrorSymbolPositionCount.Value > FractionsCode(2, 1) And DelimiterSymbolCount.Value = 2 Then
                                     e.Handled = True
                                 End If
                             Else
 
-                                If LengthDelimiter > -1 And ErrorSymbolPositionCount.Text = FractionsCode(2, 1) And _
-                                DelimiterSymbolCount.Text = 2 Then
+                                If LengthDelimiter > -1 And ErrorSymbolPositionCount.Value = FractionsCode(2, 1) And _
+                                DelimiterSymbolCount.Value = 2 Then
                                     If CStr(e.KeyChar) <> DelimiterChar Then
                                         Me.AppendText(e.KeyChar.ToString)
                                         Me.AppendText(DelimiterChar)
                                         e.Handled = True
-                                        DelimiterSymbolCount.Text += 1
+                                        DelimiterSymbolCount.Value += 1
                                     End If
                                 End If
                                 If FractionsCode(4, 1) = Nothing Then
-                                    If ErrorSymbolPositionCount.Text > FractionsCode(3, 1) And DelimiterSymbolCount.Text = 3 Then
+                                    If ErrorSymbolPositionCount.Value > FractionsCode(3, 1) And DelimiterSymbolCount.Value = 3 Then
                                         e.Handled = True
                                     End If
                                 Else
 
-                                    If LengthDelimiter > -1 And ErrorSymbolPositionCount.Text = FractionsCode(3, 1) And _
-                                    DelimiterSymbolCount.Text = 3 Then
+                                    If LengthDelimiter > -1 And ErrorSymbolPositionCount.Value = FractionsCode(3, 1) And _
+                                    DelimiterSymbolCount.Value = 3 Then
                                         If CStr(e.KeyChar) <> DelimiterChar Then
                                             Me.AppendText(e.KeyChar.ToString)
                                             Me.AppendText(DelimiterChar)
                                             e.Handled = True
-                                            DelimiterSymbolCount.Text += 1
+                                            DelimiterSymbolCount.Value += 1
                                         End If
                                     End If
 
                                     ' The fifth part is always the last, so it only caps its
                                     ' length.
-                                    If ErrorSymbolPositionCount.Text > FractionsCode(4, 1) And DelimiterSymbolCount.Text = 4 Then
+                                    If ErrorSymbolPositionCount.Value > FractionsCode(4, 1) And DelimiterSymbolCount.Value = 4 Then
                                         e.Handled = True
                                     End If
                                 End If
@@ -522,21 +521,21 @@ Public Class FractionTextBox
                 ' The text ends with a delimiter, so Backspace removes it and moves back to the
                 ' previous part.
                 If Length - LengthDelimiter = 1 Then
-                    DelimiterSymbolCount.Text -= 1
+                    DelimiterSymbolCount.Value -= 1
 
                     If LengthDelimiter > -1 Then
-                        ErrorSymbolPositionCount.Text = Length - LengthDelimiter
+                        ErrorSymbolPositionCount.Value = Length - LengthDelimiter
                     Else
 
-                        ErrorSymbolPositionCount.Text -= 1
+                        ErrorSymbolPositionCount.Value -= 1
                     End If
                 Else
 
                     If LengthDelimiter > -1 Then
-                        ErrorSymbolPositionCount.Text = Length - LengthDelimiter - 1
+                        ErrorSymbolPositionCount.Value = Length - LengthDelimiter - 1
                     Else
 
-                        ErrorSymbolPositionCount.Text = Length - 1
+                        ErrorSymbolPositionCount.Value = Length - 1
                     End If
                 End If
 

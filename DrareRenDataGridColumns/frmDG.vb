@@ -166,11 +166,11 @@ Public Class frmDG
     End Structure
 
     ''' <summary>
-    ''' Snapshot of the grid. Text carries the bound DataTable, whose Rows.Count feeds the row
+    ''' Snapshot of the grid. Table carries the bound DataTable, whose Rows.Count feeds the row
     ''' label.
     ''' </summary>
     Private Structure clsTable
-        Dim Text As DataTable
+        Dim Table As DataTable
         Dim BackColor As Color
         Dim ForeColor As Color
         Dim Enabled As Boolean
@@ -465,7 +465,7 @@ Public Class frmDG
     Private Sub DataGrid1_CurrentCellChanged2(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.Enter
 
 
-        DGControl.Text = DataGrid1.DataSource
+        DGControl.Table = DataGrid1.DataSource
         DGControl.BackColor = DataGrid1.BackColor
         DGControl.ForeColor = DataGrid1.ForeColor
         DGControl.Enabled = True
@@ -473,7 +473,7 @@ Public Class frmDG
         DGControl.Height = DataGrid1.Height
         DGControl.Visible = True
         ' CurrentRowIndex is zero based: index 4 of 10 rows shows "5 of 10".
-        lbl.Text = CType(DataGrid1.CurrentRowIndex + 1, String) & " of " & CType(DGControl.Text.Rows.Count, String)
+        lbl.Text = CType(DataGrid1.CurrentRowIndex + 1, String) & " of " & CType(DGControl.Table.Rows.Count, String)
 
         lbl.Refresh()
 
@@ -487,14 +487,14 @@ Public Class frmDG
     Private Sub DataGrid1_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.CurrentCellChanged
 
         Try
-            DGControl.Text = DataGrid1.DataSource
+            DGControl.Table = DataGrid1.DataSource
             DGControl.BackColor = DataGrid1.BackColor
             DGControl.ForeColor = DataGrid1.ForeColor
             DGControl.Enabled = True
             DGControl.Width = DataGrid1.Width
             DGControl.Height = DataGrid1.Height
             DGControl.Visible = True
-            lbl.Text = CType(DataGrid1.CurrentRowIndex + 1, String) & " of " & CType(DGControl.Text.Rows.Count, String)
+            lbl.Text = CType(DataGrid1.CurrentRowIndex + 1, String) & " of " & CType(DGControl.Table.Rows.Count, String)
 
             lbl.Refresh()
         Catch ex As Exception
