@@ -158,11 +158,11 @@ namespace Quote
 					CaseSensitive = table.CaseSensitive;
 				}
 				// Locales are compared by name with a case-sensitive ordinal string compare.
-				if (Operators.CompareString(table.Locale.ToString(), table.DataSet.Locale.ToString(), false) != 0)
+				if (table.Locale.ToString() != table.DataSet.Locale.ToString())
 				{
 					Locale = table.Locale;
 				}
-				if (Operators.CompareString(table.Namespace, table.DataSet.Namespace, false) != 0)
+				if (table.Namespace != table.DataSet.Namespace)
 				{
 					Namespace = table.Namespace;
 				}

@@ -5,8 +5,6 @@ using System.Diagnostics;
 using System.Runtime.CompilerServices;
 using System.Runtime.Serialization;
 using System.Xml;
-using Microsoft.VisualBasic.CompilerServices;
-using Microsoft.VisualBasic;
 using System.Collections;
 using System.Xml.Schema;
 using System.IO;
@@ -193,11 +191,11 @@ namespace Quote {
                 if ((table.CaseSensitive != table.DataSet.CaseSensitive)) {
                     this.CaseSensitive = table.CaseSensitive;
                 }
-                // The false argument makes this a binary, case-sensitive comparison.
-                if ((StringType.StrCmp(table.Locale.ToString(), table.DataSet.Locale.ToString(), false) != 0)) {
+                // Locales are compared by name, case-sensitively.
+                if ((table.Locale.ToString() != table.DataSet.Locale.ToString())) {
                     this.Locale = table.Locale;
                 }
-                if ((StringType.StrCmp(table.Namespace, table.DataSet.Namespace, false) != 0)) {
+                if ((table.Namespace != table.DataSet.Namespace)) {
                     this.Namespace = table.Namespace;
                 }
                 this.Prefix = table.Prefix;

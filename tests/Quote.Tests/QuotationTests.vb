@@ -17,7 +17,7 @@ Public Class QuotationTests
         Next
     End Sub
 
-    ' New quote with the issue's two lines, added through Form2.
+    ' New quote with two lines, added through Form2.
     Private Sub NewQuote(ByVal ref As String)
         frm.btnNew.PerformClick()
         frm.txtRef.Text = ref

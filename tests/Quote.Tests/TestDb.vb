@@ -2,7 +2,7 @@ Imports Mono.Data.Sqlite
 Imports Xunit
 
 ''' <summary>
-''' A database made from the shipped schema with the issue's rows, in a new folder that
+''' A database made from the shipped schema with a few rows, in a new folder that
 ''' QUOTE_DATA_DIR points the OleDb stand-in at; and a way to answer the dialogs a form raises.
 ''' </summary>
 Public Module TestDb
